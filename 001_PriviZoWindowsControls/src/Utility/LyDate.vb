@@ -1,0 +1,12 @@
+Imports PriviZo.Windows.Resources
+
+Namespace Utility
+    ''' <summary>
+    ''' 日期
+    ''' </summary>
+    ''' <remarks></remarks>
+    Public Class LyDate
+
+    End Class
+
+End Namespace

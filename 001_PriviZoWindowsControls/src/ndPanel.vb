@@ -1,0 +1,46 @@
+Imports System.ComponentModel
+
+Public Class ndPanel
+    Inherits Panel
+
+    Public Enum ndSizeMode
+        Normal
+        StretchImage
+        CenterImage
+    End Enum
+
+    ''' <summary>
+    ''' Holds four comma-separated values in the order Width1, Height1, Width2, Height2.
+    ''' </summary>
+    <Category("PriviZo 属性"), Description("背景图片的切割位置（Width1,Height1,Width2,Height2）")> _
+    Public Property ndSplit As String
+
+    ''' <summary>
+    ''' Write-only; until set, the mode is Normal, the enum's zero value.
+    ''' </summary>
+    Public WriteOnly Property SizeMode() As ndSizeMode
+        Set(ByVal value As ndSizeMode)
+            m_SizeMode = value
+        End Set
+    End Property
+    Dim m_SizeMode As ndSizeMode
+
+    <Category("PriviZo 属性"), Description("需要显示的背景图片")> _
+    Public Property ndBackgroundImage() As Image
+        Get
+            Return m_imgBackImage
+        End Get
+        Set(ByVal value As Image)
+            m_imgBackImage = value
+        End Set
+    End Property
+    Dim m_imgBackImage As Image
+
+    ''' <summary>
+    ''' Repaint on resize, because stretched or centred image placement depends on the size.
+    ''' </summary>
+    Private Sub MainForm_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
+        Me.Invalidate()
+    End Sub
+
+End Class

@@ -1,0 +1,41 @@
+Imports System.ComponentModel
+
+''' <summary>
+''' 在 ndTreeView.SelectedIndexChanged 事件的参数
+''' </summary>
+''' <remarks></remarks>
+Public Class ndTreeView_SelectedIndexChanged_EventArgs
+    Inherits System.EventArgs
+    ''' <summary>
+    ''' Always ByMouse: no constructor or setter in this class changes it.
+    ''' </summary>
+    Private m_action As TreeViewAction = System.Windows.Forms.TreeViewAction.ByMouse
+    Private m_node As ndTreeNode
+    Private m_cancel As Boolean = False
+
+    Public Sub New(ByVal Node As ndTreeNode)
+        m_node = Node
+    End Sub
+
+    Public ReadOnly Property Action() As TreeViewAction
+        Get
+            Return m_action
+        End Get
+    End Property
+
+    Public ReadOnly Property Node() As ndTreeNode
+        Get
+            Return m_node
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' Write-only here; m_cancel starts False.
+    ''' </summary>
+    Public WriteOnly Property Cancel() As Boolean
+        Set(ByVal value As Boolean)
+            m_cancel = value
+        End Set
+    End Property
+
+End Class
