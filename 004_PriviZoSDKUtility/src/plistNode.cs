@@ -2,7 +2,7 @@ using System;
 using System.Collections.Generic;
 using System.Linq;
 
-namespace iPhoneImportSyncGuide
+namespace PriviZo.SDK.Utility
 {
     public partial class plistDocument
     {
@@ -23,6 +23,17 @@ namespace iPhoneImportSyncGuide
         {
             get { return m_InnerXML; }
         }
+        /// <summary>
+        /// Reads an XML plist file; DocumentElement is its root &lt;plist&gt; element, as in an
+        /// XmlDocument.
+        /// </summary>
+        public void Load(string file)
+        {
+            m_InnerXML = System.IO.File.ReadAllText(file, Common.CheckEncoding(file));
+            int start = m_InnerXML.IndexOf("<plist");
+            int end = m_InnerXML.LastIndexOf("</plist>");
+            m_DocumentElement = new plistNode(end > start ? m_InnerXML.Substring(start, end - start + 8) : m_InnerXML.Substring(Math.Max(start, 0)));
+        }
         private plistNode m_DocumentElement;
         public plistNode DocumentElement
         {
@@ -36,7 +47,7 @@ namespace iPhoneImportSyncGuide
         private string m_InnerXML = "";
         private string m_FullXML = "";
         private List<plistNode> m_ChildNodes = new List<plistNode> { };
-        private List<plistKey> m_Keys = new List<plistKey> { };
+        private plistKeyList m_Keys = new plistKeyList();
         public string Name
         {
             get { return m_Name; }
@@ -59,7 +70,7 @@ namespace iPhoneImportSyncGuide
 
             this.m_HasChildNodes = false;
             this.m_ChildNodes = new List<plistNode>();
-            this.m_Keys = new List<plistKey>();
+            this.m_Keys = new plistKeyList();
             // Nothing after the opening tag means an unclosed or self-contained element; inner
             // text is empty.
             if (site.GetNextElement.Length == 0)
@@ -198,13 +209,18 @@ namespace iPhoneImportSyncGuide
         {
             get { return m_FullXML; }
         }
-        public List<plistKey> Keys
+        public plistKeyList Keys
         {
             get { return m_Keys; }
         }
         public plistKey GetKeyByName(string key)
         {
             return this.GetKeys(key);
+        }
+        /// <summary>The first key of this dict with the given name, or null.</summary>
+        public plistKey GetKeys(string key)
+        {
+            return m_Keys[key];
         }
     }
     /// <summary>
@@ -312,6 +328,14 @@ namespace iPhoneImportSyncGuide
         public void Reset()
         {
             this.m_SeekPosition = 0;
+        }
+    }
+    /// <summary>The keys of a dict; Keys("name") gives the key of that name or null.</summary>
+    public class plistKeyList : List<plistKey>
+    {
+        public plistKey this[string name]
+        {
+            get { return Find(k => k.Name == name); }
         }
     }
     /// <summary>
