@@ -13,10 +13,10 @@ namespace PriviZo.Functions.Calendar
 		private bool cancel = false;
 
 		public int OldDisplayDays { get { return this.oldDisplayDays; } }
-		public int NewDisplayDays { set { this.newDisplayDays = value; } }
+		public int NewDisplayDays { get { return this.newDisplayDays; } set { this.newDisplayDays = value; } }
 		public DateTime FirstDate { get { return this.firstDate; } }
 
-		public bool Cancel { set { this.cancel = value; } }
+		public bool Cancel { get { return this.cancel; } set { this.cancel = value; } }
 
 		public DisplayDaysChangedEventArgs()
 		{

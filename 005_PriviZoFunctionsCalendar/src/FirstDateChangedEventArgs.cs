@@ -12,9 +12,9 @@ namespace PriviZo.Functions.Calendar
 		private bool cancel = false;
 
 		public DateTime OldFirstDate { get { return this.oldFirstDate; } }
-		public DateTime NewFirstDate { set { this.newFirstDate = value; } }
+		public DateTime NewFirstDate { get { return this.newFirstDate; } set { this.newFirstDate = value; } }
 
-		public bool Cancel { set { this.cancel = value; } }
+		public bool Cancel { get { return this.cancel; } set { this.cancel = value; } }
 
 		public FirstDateChangedEventArgs()
 		{

@@ -101,5 +101,11 @@ namespace PriviZo.Functions.Calendar
         List<DateTime> dateSelectionList = new List<DateTime>();
 
         #endregion
+
+        public void Dispose()
+        {
+            if (m_region != null) m_region.Dispose();
+            m_font.Dispose();
+        }
     }
 }

@@ -274,12 +274,18 @@ namespace PriviZo.Functions.Calendar
                 // value again fires nothing.
                 if (this.displayDays != value)
                 {
-                    this.displayDays = value;
+                    DisplayDaysChangedEventArgs e = new DisplayDaysChangedEventArgs(this.m_firstDate, this.displayDays, value);
 
                     if (DisplayDaysChanged != null)
                     {
-                        DisplayDaysChanged(this, new DisplayDaysChangedEventArgs(this.displayDays));
+                        DisplayDaysChanged(this, e);
                     }
+
+                    if (e.Cancel)
+                    {
+                        return;
+                    }
+                    this.displayDays = e.NewDisplayDays;
 
                     Invalidate();
                 }
@@ -299,12 +305,18 @@ namespace PriviZo.Functions.Calendar
                 // and fires FirstDateChanged.
                 if (this.m_firstDate != value)
                 {
-                    this.m_firstDate = value;
+                    FirstDateChangedEventArgs e = new FirstDateChangedEventArgs(this.m_firstDate, value);
 
                     if (FirstDateChanged != null)
                     {
-                        FirstDateChanged(this, new FirstDateChangedEventArgs(this.m_firstDate));
+                        FirstDateChanged(this, e);
                     }
+
+                    if (e.Cancel)
+                    {
+                        return;
+                    }
+                    this.m_firstDate = e.NewFirstDate;
 
                     Invalidate();
                 }
@@ -485,9 +497,6 @@ namespace PriviZo.Functions.Calendar
     [Serializable]
     public partial class ndScheduleListItem : IDisposable
     {
-        /// <summary>
-        /// Most properties are write-only from outside; only StartDate and EndDate are readable.
-        /// </summary>
         private string m_name = string.Empty;
         private string m_text = string.Empty;
         private bool m_allDay = false;
@@ -520,6 +529,10 @@ namespace PriviZo.Functions.Calendar
         [Category("ScheduleListItem")]
         public string Name
         {
+            get
+            {
+                return m_name;
+            }
             set
             {
                 m_name = value;
@@ -528,6 +541,10 @@ namespace PriviZo.Functions.Calendar
         [Category("ScheduleListItem")]
         public string Text
         {
+            get
+            {
+                return m_text;
+            }
             set
             {
                 m_text = value;
@@ -536,6 +553,10 @@ namespace PriviZo.Functions.Calendar
         [Category("ScheduleListItem")]
         public bool AllDay
         {
+            get
+            {
+                return m_allDay;
+            }
             set
             {
                 m_allDay = value;
@@ -544,6 +565,10 @@ namespace PriviZo.Functions.Calendar
         [Category("ScheduleListItem")]
         public bool Readonly
         {
+            get
+            {
+                return m_readonly;
+            }
             set
             {
                 m_readonly = value;
@@ -552,6 +577,10 @@ namespace PriviZo.Functions.Calendar
         [Category("ScheduleListItem")]
         public ContentAlignment TextAlign
         {
+            get
+            {
+                return m_textAlign;
+            }
             set
             {
                 m_textAlign = value;
@@ -560,6 +589,10 @@ namespace PriviZo.Functions.Calendar
         [Category("ScheduleListItem")]
         public Font Font
         {
+            get
+            {
+                return m_font;
+            }
             set
             {
                 m_font = value;
@@ -568,6 +601,10 @@ namespace PriviZo.Functions.Calendar
         [Category("ScheduleListItem")]
         public Color BackColor
         {
+            get
+            {
+                return m_backColor;
+            }
             set
             {
                 m_backColor = value;
@@ -576,6 +613,10 @@ namespace PriviZo.Functions.Calendar
         [Category("ScheduleListItem")]
         public Color ForeColor
         {
+            get
+            {
+                return m_foreColor;
+            }
             set
             {
                 m_foreColor = value;
@@ -584,6 +625,10 @@ namespace PriviZo.Functions.Calendar
         [Category("ScheduleListItem")]
         public Color BorderColor
         {
+            get
+            {
+                return m_borderColor;
+            }
             set
             {
                 m_borderColor = value;
@@ -616,6 +661,10 @@ namespace PriviZo.Functions.Calendar
         [Browsable(false)]
         public object Tag
         {
+            get
+            {
+                return m_tag;
+            }
             set
             {
                 m_tag = value;
@@ -671,6 +720,13 @@ namespace PriviZo.Functions.Calendar
             m_startDate = start;
             m_endDate = end;
             m_readonly = isReadonly;
+        }
+
+        public void Dispose()
+        {
+            DateRectDic.Clear();
+            DateConflictDic.Clear();
+            m_font.Dispose();
         }
     }
 }

@@ -10,6 +10,10 @@ namespace PriviZo.Functions.Calendar
         ndScheduleListItem item;
         public ndScheduleListItem Item
         {
+            get
+            {
+                return this.item;
+            }
             set
             {
                 this.item = value;
@@ -19,6 +23,10 @@ namespace PriviZo.Functions.Calendar
         bool cancel = false;
         public bool Cancel
         {
+            get
+            {
+                return this.cancel;
+            }
             set
             {
                 this.cancel = value;

@@ -11,6 +11,10 @@ namespace PriviZo.Functions.Calendar
         ndScheduleListItem item;
         public ndScheduleListItem Item
         {
+            get
+            {
+                return this.item;
+            }
             set
             {
                 this.item = value;
@@ -20,6 +24,10 @@ namespace PriviZo.Functions.Calendar
         DateTime fromDate;
         public DateTime FromDate
         {
+            get
+            {
+                return this.fromDate;
+            }
             set
             {
                 this.fromDate = value;
@@ -29,6 +37,10 @@ namespace PriviZo.Functions.Calendar
         DateTime toDate;
         public DateTime ToDate
         {
+            get
+            {
+                return this.toDate;
+            }
             set
             {
                 this.toDate = value;
@@ -47,6 +59,10 @@ namespace PriviZo.Functions.Calendar
         bool cancel = false;
         public bool Cancel
         {
+            get
+            {
+                return this.cancel;
+            }
             set
             {
                 this.cancel = value;

@@ -9,6 +9,10 @@ namespace PriviZo.Functions.Calendar
     {
         public DateTime Start
         {
+            get
+            {
+                return this.start;
+            }
             set
             {
                 this.start = value;
@@ -17,6 +21,10 @@ namespace PriviZo.Functions.Calendar
 
         public DateTime End
         {
+            get
+            {
+                return this.end;
+            }
             set
             {
                 this.end = value;
@@ -26,6 +34,10 @@ namespace PriviZo.Functions.Calendar
         ndScheduleListItem item;
         public ndScheduleListItem Item
         {
+            get
+            {
+                return this.item;
+            }
             set
             {
                 this.item = value;
@@ -35,6 +47,10 @@ namespace PriviZo.Functions.Calendar
         bool cancel;
         public bool Cancel
         {
+            get
+            {
+                return this.cancel;
+            }
             set
             {
                 this.cancel = value;

@@ -3,7 +3,7 @@ using System;
 namespace PriviZo.Functions.Calendar
 {
 	/// <summary>
-	/// Holds the start and end of a changed selection; both are only written here.
+	/// Holds the start and end of a changed selection.
 	/// </summary>
 	public class SelectionRangeChangedEventArgs : EventArgs
 	{
@@ -12,11 +12,13 @@ namespace PriviZo.Functions.Calendar
 
 		public DateTime Start
 		{
+			get { return this.start; }
 			set { this.start = value; }
 		}
 
 		public DateTime End
 		{
+			get { return this.end; }
 			set { this.end = value; }
 		}
 

@@ -150,6 +150,12 @@ namespace PriviZo.Functions.Calendar
             m_font = m_calendar.DayFont;
             m_textAlign = m_calendar.DayTextAlign;
         }
+
+        public void Dispose()
+        {
+            m_regionMore.Dispose();
+            if (m_region != null) m_region.Dispose();
+        }
     }
 
 

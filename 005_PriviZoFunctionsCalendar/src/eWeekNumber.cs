@@ -47,5 +47,11 @@ namespace PriviZo.Functions.Calendar
 			// Fixed 8.25 regular size in the calendar's font family.
 			m_font = new Font(m_calendar.Font.FontFamily.Name, (float)8.25, FontStyle.Regular);
 		}
+
+		public void Dispose()
+		{
+			if (m_region != null) m_region.Dispose();
+			m_font.Dispose();
+		}
 	}
 }

@@ -20,9 +20,9 @@ namespace PriviZo.Functions.Calendar
 		public static System.Collections.ArrayList ReadFile(string fileInput)
 		{
 			// Define a regular expression to state separation between each entry.
-			Regex regex = new Regex("(BEGIN:VCAL(.)+?END:VCAL)", RegexOptions.Singleline);
+			Regex regex = new Regex("(BEGIN:VCAL(.)+?END:VCALENDAR)", RegexOptions.Singleline);
 			// Singleline lets the dot cross line breaks, and the lazy match makes each entry stop
-			// at its nearest END:VCAL; empty input gives an empty list.
+			// at its nearest END:VCALENDAR; empty input gives an empty list.
 			System.Collections.ArrayList arrayList = new System.Collections.ArrayList();
 			//Match the regular expression with the entries available in the input.
 			foreach (Match match in regex.Matches(fileInput))
