@@ -86,7 +86,7 @@ namespace PriviZo.Functions.Calendar
         /// </summary>
         void LayoutItems()
         {
-            int sbw = this.scrollbar.Visible ? this.scrollbar.Width : 0;
+            int sbw = this.scrollbarVisiable ? this.scrollbar.Width : 0;
             this.m_Rect = new Rectangle(hourLabelWidth, headerHeight, Math.Max(0, this.ClientSize.Width - hourLabelWidth - sbw), Math.Max(0, this.ClientSize.Height - headerHeight));
 
             foreach (ndScheduleListItem item in this.m_itemList)
