@@ -1,5 +1,6 @@
 #Const Alpha = 35
 Imports System.ComponentModel
+Imports PriviZo.Windows.Drawing
 
 Public Class ndLabel
     Inherits Label
@@ -83,6 +84,58 @@ Public Class ndLabel
     ''' </summary>
     Private Sub MainForm_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
         Me.Invalidate()
+    End Sub
+
+    ''' <summary>
+    ''' Background (the parent's, when BackColor is transparent), then the icon at
+    ''' ndIconImageAlign, then the text with an optional shadow; grey when disabled.
+    ''' </summary>
+    Protected Overrides Sub OnPaint(ByVal e As System.Windows.Forms.PaintEventArgs)
+        MyBase.OnPaintBackground(e)
+        Dim rect As Rectangle = Me.ClientRectangle
+        If m_imgIcon IsNot Nothing AndAlso Not m_HideImage Then
+            Dim iconRect As Rectangle = AlignRect(rect, m_imgIcon.Size, m_IconImageAlign)
+            e.Graphics.DrawImage(m_imgIcon, iconRect)
+            Select Case m_IconImageAlign
+                Case ContentAlignment.TopLeft, ContentAlignment.MiddleLeft, ContentAlignment.BottomLeft
+                    rect = Rectangle.FromLTRB(iconRect.Right + 2, rect.Top, rect.Right, rect.Bottom)
+                Case ContentAlignment.TopRight, ContentAlignment.MiddleRight, ContentAlignment.BottomRight
+                    rect = Rectangle.FromLTRB(rect.Left, rect.Top, iconRect.Left - 2, rect.Bottom)
+            End Select
+        End If
+        Using sf As StringFormat = AlignFormat(Me.TextAlign)
+            If m_Shadow Then
+                Using shadow As New SolidBrush(Color.FromArgb(35, Color.Black))
+                    e.Graphics.DrawString(Me.Text, Me.Font, shadow, New Rectangle(rect.X + 1, rect.Y + 1, rect.Width, rect.Height), sf)
+                End Using
+            End If
+            Using brush As New SolidBrush(If(Me.Enabled, Me.ForeColor, SystemColors.GrayText))
+                e.Graphics.DrawString(Me.Text, Me.Font, brush, rect, sf)
+            End Using
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' With ndAutoSize the label takes the size of its text and icon.
+    ''' </summary>
+    Private Sub ApplyAutoSize()
+        If Not m_AutoSize Then Return
+        Dim size As Size = TextRenderer.MeasureText(Me.Text, Me.Font)
+        If m_imgIcon IsNot Nothing AndAlso Not m_HideImage Then
+            size = New Size(size.Width + m_imgIcon.Width + 2, Math.Max(size.Height, m_imgIcon.Height))
+        End If
+        Me.Size = size
+    End Sub
+
+    Protected Overrides Sub OnTextChanged(ByVal e As System.EventArgs)
+        ApplyAutoSize()
+        Me.Invalidate()
+        MyBase.OnTextChanged(e)
+    End Sub
+
+    Protected Overrides Sub OnFontChanged(ByVal e As System.EventArgs)
+        ApplyAutoSize()
+        MyBase.OnFontChanged(e)
     End Sub
 
     '这个函数会修改topmame的 AutoSize 属性，不知道这能否被禁止。先直接独立写一个。

@@ -1,4 +1,5 @@
 Imports System.ComponentModel
+Imports PriviZo.Windows.Drawing
 
 Public Class ndPanel
     Inherits Panel
@@ -7,6 +8,8 @@ Public Class ndPanel
         Normal
         StretchImage
         CenterImage
+        Stretch
+        SplitImage
     End Enum
 
     ''' <summary>
@@ -35,6 +38,25 @@ Public Class ndPanel
         End Set
     End Property
     Dim m_imgBackImage As Image
+
+    ''' <summary>
+    ''' Draws ndBackgroundImage over the background by SizeMode; Stretch and SplitImage cut it by ndSplit.
+    ''' </summary>
+    Protected Overrides Sub OnPaint(ByVal e As System.Windows.Forms.PaintEventArgs)
+        If m_imgBackImage IsNot Nothing Then
+            Select Case m_SizeMode
+                Case ndSizeMode.Normal
+                    e.Graphics.DrawImage(m_imgBackImage, New Rectangle(Point.Empty, m_imgBackImage.Size))
+                Case ndSizeMode.StretchImage
+                    e.Graphics.DrawImage(m_imgBackImage, Me.ClientRectangle)
+                Case ndSizeMode.CenterImage
+                    e.Graphics.DrawImage(m_imgBackImage, AlignRect(Me.ClientRectangle, m_imgBackImage.Size, ContentAlignment.MiddleCenter))
+                Case Else
+                    DrawSplitImage(e.Graphics, m_imgBackImage, Me.ClientRectangle, Me.ndSplit)
+            End Select
+        End If
+        MyBase.OnPaint(e)
+    End Sub
 
     ''' <summary>
     ''' Repaint on resize, because stretched or centred image placement depends on the size.

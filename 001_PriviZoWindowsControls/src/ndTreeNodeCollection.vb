@@ -56,9 +56,13 @@ Public Class ndTreeNodeCollection
     ''' <remarks></remarks>
     Default Public Overridable Property Item(ByVal index As Integer) As ndTreeNode
         Get
-
+            If index < 0 OrElse index >= Count Then Return Nothing
+            Return CType(List(index), ndTreeNode)
         End Get
         Set(ByVal value As ndTreeNode)
+            Attach(value, index)
+            List(index) = value
+            RefreshTree()
         End Set
     End Property
 
@@ -70,9 +74,59 @@ Public Class ndTreeNodeCollection
     ''' <remarks></remarks>
     Default Public Overridable ReadOnly Property Item(ByVal key As String) As ndTreeNode
         Get
-
+            ' Own nodes first, then each node's sub-tree in order.
+            If String.IsNullOrEmpty(key) Then Return Nothing
+            For Each node As ndTreeNode In List
+                If node.Name = key Then Return node
+            Next
+            For Each node As ndTreeNode In List
+                Dim found As ndTreeNode = node.ChildNodes(key)
+                If found IsNot Nothing Then Return found
+            Next
+            Return Nothing
         End Get
     End Property
+
+    ''' <summary>
+    ''' 添加节点
+    ''' </summary>
+    Public Function Add(ByVal node As ndTreeNode) As Integer
+        Attach(node, Count)
+        Add = List.Add(node)
+        RefreshTree()
+    End Function
+
+    ''' <summary>
+    ''' Links the node to its parent and, with its sub-tree, to the owner's tree view.
+    ''' </summary>
+    Private Sub Attach(ByVal node As ndTreeNode, ByVal index As Integer)
+        ' Top-level nodes (those in the view's own Nodes) have no parent node.
+        node.m_parent = If(owner.m_treeView IsNot Nothing AndAlso owner.m_treeView.Nodes Is Me, Nothing, owner)
+        node.m_index = index
+        SetTreeView(node, owner.m_treeView)
+    End Sub
+
+    Private Shared Sub SetTreeView(ByVal node As ndTreeNode, ByVal view As ndTreeView)
+        node.m_treeView = view
+        For Each child As ndTreeNode In node.ChildNodes
+            SetTreeView(child, view)
+        Next
+    End Sub
+
+    Private Sub RefreshTree()
+        If owner.m_treeView IsNot Nothing Then owner.m_treeView.RefreshUI()
+    End Sub
+
+    Protected Overrides Sub OnClear()
+        For Each node As ndTreeNode In List
+            node.m_parent = Nothing
+            SetTreeView(node, Nothing)
+        Next
+    End Sub
+
+    Protected Overrides Sub OnClearComplete()
+        RefreshTree()
+    End Sub
 
 
 

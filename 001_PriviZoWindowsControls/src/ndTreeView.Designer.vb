@@ -21,4 +21,16 @@ Partial Class ndTreeView
     'NOTE: The following procedure is required by the Windows Form Designer
     'It can be modified using the Windows Form Designer.  
     'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Me.SuspendLayout()
+        '
+        'ndTreeView
+        '
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.None
+        Me.Name = "ndTreeView"
+        Me.Size = New System.Drawing.Size(200, 300)
+        Me.ResumeLayout(False)
+
+    End Sub
 End Class

@@ -20,6 +20,15 @@ Public Class ndTreeView
     ''' <returns></returns>
     ''' <remarks></remarks>
     Public Property SuspendRefreshUI As Boolean
+        Get
+            Return m_SuspendRefreshUI
+        End Get
+        Set(ByVal value As Boolean)
+            m_SuspendRefreshUI = value
+            If Not value Then RefreshUI()
+        End Set
+    End Property
+    Private m_SuspendRefreshUI As Boolean
 
     ''' <summary>
     ''' 当选中节点发生变化时触发
@@ -84,10 +93,13 @@ Public Class ndTreeView
         End Get
     End Property
 
-    Dim m_ImageList As ImageList = Nothing
+    Friend m_ImageList As ImageList = Nothing
     WriteOnly Property ImageList() As ImageList
         Set(ByVal value As ImageList)
             m_ImageList = value
+            For Each node As ndTreeNode In children
+                node.RefreshUI()
+            Next
         End Set
     End Property
 
@@ -95,7 +107,62 @@ Public Class ndTreeView
 
     Public WriteOnly Shadows Property Enabled() As Boolean
         Set(ByVal value As Boolean)
+            MyBase.Enabled = value
+            For Each node As ndTreeNode In children
+                node.RefreshUI()
+            Next
         End Set
     End Property
+
+    ''' <summary>
+    ''' 重新排列所有节点：每个节点是本控件的一个子控件，按树的顺序从上到下排列。
+    ''' </summary>
+    Public Sub RefreshUI()
+        If m_SuspendRefreshUI Then Return
+        Me.SuspendLayout()
+        children.Clear()
+        AddChildren(m_Nodes)
+        For i As Integer = Me.Controls.Count - 1 To 0 Step -1
+            If TypeOf Me.Controls(i) Is ndTreeNode AndAlso Not children.Contains(CType(Me.Controls(i), ndTreeNode)) Then Me.Controls.RemoveAt(i)
+        Next
+        If m_LastSelectedNode IsNot Nothing AndAlso Not children.Contains(m_LastSelectedNode) Then m_LastSelectedNode = Nothing
+        m_SuspendLayout = True
+        Dim y As Integer = Me.AutoScrollPosition.Y
+        For Each node As ndTreeNode In children
+            node.SetBounds(0, y, Me.ClientSize.Width, node.Height)
+            If node.Parent IsNot Me Then Me.Controls.Add(node)
+            y += node.Height
+        Next
+        m_SuspendLayout = False
+        Me.ResumeLayout()
+        Me.Invalidate(True)
+    End Sub
+
+    Private Sub AddChildren(ByVal nodes As ndTreeNodeCollection)
+        For i As Integer = 0 To nodes.Count - 1
+            Dim node As ndTreeNode = nodes(i)
+            node.m_index = i
+            children.Add(node)
+            AddChildren(node.ChildNodes)
+        Next
+    End Sub
+
+    Private Sub ndTreeView_Resize(ByVal sender As Object, ByVal e As System.EventArgs)
+        If m_SuspendLayout Then Return
+        For Each node As ndTreeNode In children
+            node.Width = Me.ClientSize.Width
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' A node became checked or unchecked: keep a single checked node and report the new one.
+    ''' </summary>
+    Friend Sub OnNodeCheckedChanged(ByVal node As ndTreeNode)
+        If Not node.Checked OrElse node Is m_LastSelectedNode Then Return
+        Dim last As ndTreeNode = m_LastSelectedNode
+        m_LastSelectedNode = node
+        If last IsNot Nothing Then last.Checked = False
+        RaiseEvent SelectedIndexChanged(Me, New ndTreeView_SelectedIndexChanged_EventArgs(node))
+    End Sub
 
 End Class

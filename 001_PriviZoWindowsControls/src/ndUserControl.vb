@@ -11,7 +11,7 @@ Public Class ndLayoutContainer
     'Designer
     Private m_MousePoint As Point
     Private m_MouseDown As Boolean
-    Private m_MinWidth As Integer
+    Private m_MinWidth As Integer = 60
     Private m_InfoPanelVisible As Boolean
     Private m_InfoText As String
 
@@ -20,19 +20,62 @@ Public Class ndLayoutContainer
 #Region " Events "
 
     ''' <summary>
-    ''' The click delegates take no parameters, so handlers receive neither a sender nor event data.
+    ''' Raised by the tool buttons ndButton1..4, with this container as sender.
     ''' </summary>
     Public Event Button1_Click As Button1_ClickEventHandler
-    Delegate Sub Button1_ClickEventHandler()
+    Delegate Sub Button1_ClickEventHandler(ByVal sender As Object, ByVal e As System.EventArgs)
 
     Public Event Button2_Click As Button2_ClickEventHandler
-    Delegate Sub Button2_ClickEventHandler()
+    Delegate Sub Button2_ClickEventHandler(ByVal sender As Object, ByVal e As System.EventArgs)
 
     Public Event Button3_Click As Button3_ClickEventHandler
-    Delegate Sub Button3_ClickEventHandler()
+    Delegate Sub Button3_ClickEventHandler(ByVal sender As Object, ByVal e As System.EventArgs)
 
     Public Event Button4_Click As Button4_ClickEventHandler
-    Delegate Sub Button4_ClickEventHandler()
+    Delegate Sub Button4_ClickEventHandler(ByVal sender As Object, ByVal e As System.EventArgs)
+
+    Private Sub ndButton1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ndButton1.Click
+        RaiseEvent Button1_Click(Me, e)
+    End Sub
+
+    Private Sub ndButton2_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ndButton2.Click
+        RaiseEvent Button2_Click(Me, e)
+    End Sub
+
+    Private Sub ndButton3_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ndButton3.Click
+        RaiseEvent Button3_Click(Me, e)
+    End Sub
+
+    Private Sub ndButton4_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ndButton4.Click
+        RaiseEvent Button4_Click(Me, e)
+    End Sub
+
+    ''' <summary>
+    ''' Dragging the splitter sets Panel1Width, keeping both columns at least m_MinWidth wide.
+    ''' </summary>
+    Private Sub Spliter_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Spliter.MouseDown
+        m_MouseDown = (e.Button = MouseButtons.Left)
+        m_MousePoint = e.Location
+    End Sub
+
+    Private Sub Spliter_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Spliter.MouseMove
+        If Not m_MouseDown Then Return
+        Dim width As Integer = Me.Panel1Width + e.X - m_MousePoint.X
+        Me.Panel1Width = Math.Max(m_MinWidth, Math.Min(width, Me.ClientSize.Width - Me.Spliter.Width - m_MinWidth))
+    End Sub
+
+    Private Sub Spliter_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Spliter.MouseUp
+        m_MouseDown = False
+    End Sub
+
+    ''' <summary>
+    ''' The info panel shows ndInfoTitle above the controls placed in it.
+    ''' </summary>
+    Private Sub ndPanel3_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles ndPanel3.Paint
+        Using font As New Font(Me.ndPanel3.Font, FontStyle.Bold), brush As New SolidBrush(Color.FromArgb(&H50, &H5D, &H6D))
+            e.Graphics.DrawString(m_InfoText, font, brush, 6, 14)
+        End Using
+    End Sub
 
 #End Region
 
@@ -120,7 +163,7 @@ Public Class ndLayoutContainer
     End Property
 
     ''' <summary>
-    ''' Only stores the string; this setter updates nothing on screen.
+    ''' The title drawn at the top of the info panel (Panel3).
     ''' </summary>
     Public Property ndInfoTitle() As String
         Get
@@ -128,6 +171,7 @@ Public Class ndLayoutContainer
         End Get
         Set(ByVal Value As String)
             Me.m_InfoText = Value
+            Me.ndPanel3.Invalidate()
         End Set
     End Property
 
@@ -151,10 +195,10 @@ Public Class ndLayoutContainer
 
     Public Property ndStatusRightIcon() As Image
         Get
-            Return Me.lbl_Status_Right.Image
+            Return Me.lbl_Status_Right.ndIconImage
         End Get
         Set(ByVal Value As Image)
-            Me.lbl_Status_Right.Image = Value
+            Me.lbl_Status_Right.ndIconImage = Value
         End Set
     End Property
 
@@ -183,7 +227,8 @@ Public Class ndLayoutContainer
             Return Me.ndPanel1.Width
         End Get
         Set(ByVal Value As Integer)
-            Me.ndPanel1.Width = Value
+            ' Panel1 fills the left column, so the column takes the width.
+            Me.TableLayoutPanel1.Width = Value
         End Set
     End Property
 
@@ -211,8 +256,8 @@ Public Class ndLayoutContainer
     Public Delegate Sub InfoPanelVisibleChangedEventHandler(ByVal sender As Object, ByVal e As InfoPanel_VisibleChanged_EventArgs)
     Public Event InfoPanelVisibleChanged As InfoPanelVisibleChangedEventHandler
     ''' <summary>
-    ''' The event is raised on every set, even when the value does not change. The setter itself
-    ''' shows or hides nothing.
+    ''' Shows or hides the info panel (Panel3) below Panel1. The event is raised on every set, even
+    ''' when the value does not change.
     ''' </summary>
     Public Property InfoPanelVisible() As Boolean
         Get
@@ -220,6 +265,8 @@ Public Class ndLayoutContainer
         End Get
         Set(ByVal Value As Boolean)
             Me.m_InfoPanelVisible = Value
+            Me.TableLayoutPanel1.RowStyles(1).Height = If(Value, 110, 0)
+            Me.ndPanel3.Visible = Value
             RaiseEvent InfoPanelVisibleChanged(Me, New InfoPanel_VisibleChanged_EventArgs(Value))
         End Set
     End Property
