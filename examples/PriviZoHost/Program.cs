@@ -1,0 +1,32 @@
+using System;
+using System.IO;
+using System.Windows.Forms;
+using PriviZo.Mobile.iPhone;
+using PriviZo.Windows.Forms;
+
+namespace PriviZoHost
+{
+    /// <summary>
+    /// Does the host's part and no more: makes the phone (the folder named by PRIVIZO_PHONE_ROOT)
+    /// and the screen texts (en_US.txt), then runs the verb: PriviZoHost verb [arguments].
+    /// </summary>
+    static class Program
+    {
+        public static readonly iPhoneInterface Phone = new iPhoneInterface();
+        public static readonly ResourceInterface Resource = new ResourceInterface(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "en_US.txt"));
+
+        [STAThread]
+        static int Main(string[] args)
+        {
+            switch (args.Length > 0 ? args[0].ToLower() : "")
+            {
+                case "rss": RssExample.Run(args); break;
+                case "schedule": ScheduleExample.Run(args); break;
+                default:
+                    Console.Error.WriteLine("usage: PriviZoHost rss|record|controls|schedule|upload|sync [arguments]");
+                    return 1;
+            }
+            return 0;
+        }
+    }
+}
