@@ -21,7 +21,6 @@ namespace PriviZoHost
             switch (args.Length > 0 ? args[0].ToLower() : "")
             {
                 case "rss": RssExample.Run(args); break;
-                case "schedule": ScheduleExample.Run(args); break;
                 default:
                     Console.Error.WriteLine("usage: PriviZoHost rss|record|controls|schedule|upload|sync [arguments]");
                     return 1;
