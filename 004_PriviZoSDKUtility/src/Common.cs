@@ -39,7 +39,7 @@ namespace PriviZo.SDK.Utility
         {
             Match m = Regex.Match(text ?? "", "<key>\\s*" + Regex.Escape(key) + "\\s*</key>\\s*<(\\w+)\\s*(/>|>(.*?)</\\1>)", RegexOptions.Singleline);
             if (!m.Success) return "";
-            return m.Groups[2].Value == "/>" ? m.Groups[1].Value : m.Groups[3].Value;
+            return m.Groups[2].Value == "/>" ? m.Groups[1].Value : System.Net.WebUtility.HtmlDecode(m.Groups[3].Value);
         }
 
         /// <summary>The file's encoding: its BOM, else UTF-8 when the bytes are valid UTF-8, else GB2312.</summary>

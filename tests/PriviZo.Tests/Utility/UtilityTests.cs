@@ -45,8 +45,8 @@ namespace PriviZo.Tests.Utility
         [Fact]
         public void SearchXmlByKeyHitAndMiss()
         {
-            string text = "<dict><key>RDPxlPackageName</key>\n\t<string>Reader</string><key>On</key><true/></dict>";
-            Assert.Equal("Reader", Common.SearchXmlByKey(text, "RDPxlPackageName"));
+            string text = "<dict><key>RDPxlPackageName</key>\n\t<string>R&amp;D</string><key>On</key><true/></dict>";
+            Assert.Equal("R&D", Common.SearchXmlByKey(text, "RDPxlPackageName"));
             Assert.Equal("true", Common.SearchXmlByKey(text, "On"));
             Assert.Equal("", Common.SearchXmlByKey(text, "RDPxlPackageIcon"));
         }
