@@ -49,11 +49,11 @@ Partial Public Class ndTreeNode
     End Property
 
     ''' <summary>
-    ''' A click checks an item; a group label is never checked.
+    ''' A click checks an item; a group label is never checked. RadioButton.OnClick is not called:
+    ''' Mono's toggles Checked even with AutoCheck off.
     ''' </summary>
     Protected Overrides Sub OnClick(ByVal e As System.EventArgs)
         If Not Me.IsGroupLabel AndAlso Not Me.Checked Then Me.Checked = True
-        MyBase.OnClick(e)
     End Sub
 
     ''' <summary>

@@ -1,4 +1,5 @@
 Imports System.Drawing.Drawing2D
+Imports System.Drawing.Imaging
 
 Namespace Global.PriviZo.Windows.Drawing
 
@@ -31,6 +32,7 @@ Namespace Global.PriviZo.Windows.Drawing
             If m.Left + m.Right >= w OrElse m.Top + m.Bottom >= h OrElse m.Left + m.Right > dest.Width OrElse m.Top + m.Bottom > dest.Height Then
                 m = Padding.Empty
             End If
+            Dim src As Bitmap = If(TryCast(img, Bitmap), New Bitmap(img))
             Dim oldMode As InterpolationMode = g.InterpolationMode
             Dim oldOffset As PixelOffsetMode = g.PixelOffsetMode
             g.InterpolationMode = InterpolationMode.NearestNeighbor
@@ -42,11 +44,19 @@ Namespace Global.PriviZo.Windows.Drawing
             For row As Integer = 0 To 2
                 For col As Integer = 0 To 2
                     If sx(col + 1) > sx(col) AndAlso sy(row + 1) > sy(row) AndAlso dx(col + 1) > dx(col) AndAlso dy(row + 1) > dy(row) Then
-                        g.DrawImage(img, Rectangle.FromLTRB(dx(col), dy(row), dx(col + 1), dy(row + 1)), _
-                                    Rectangle.FromLTRB(sx(col), sy(row), sx(col + 1), sy(row + 1)), GraphicsUnit.Pixel)
+                        Dim target As Rectangle = Rectangle.FromLTRB(dx(col), dy(row), dx(col + 1), dy(row + 1))
+                        If m = Padding.Empty Then
+                            g.DrawImage(img, target)
+                        Else
+                            ' Each piece is cut out first: libgdiplus stretches a source rectangle wrongly.
+                            Using piece As Bitmap = src.Clone(Rectangle.FromLTRB(sx(col), sy(row), sx(col + 1), sy(row + 1)), PixelFormat.Format32bppArgb)
+                                g.DrawImage(piece, target)
+                            End Using
+                        End If
                     End If
                 Next
             Next
+            If src IsNot img Then src.Dispose()
             g.InterpolationMode = oldMode
             g.PixelOffsetMode = oldOffset
         End Sub
