@@ -23,7 +23,7 @@ Public Class ndButton
     Sub New()
         Me.SetStyle(ControlStyles.AllPaintingInWmPaint Or ControlStyles.OptimizedDoubleBuffer Or ControlStyles.UserPaint Or _
                     ControlStyles.ResizeRedraw Or ControlStyles.SupportsTransparentBackColor, True)
-        Me.SetStyle(ControlStyles.Selectable, False)
+        Me.SetStyle(ControlStyles.Selectable Or ControlStyles.StandardDoubleClick, False)
         m_TextFont = Me.Font
     End Sub
 

@@ -129,7 +129,7 @@ Public Class ndTreeView
         m_SuspendLayout = True
         Dim y As Integer = Me.AutoScrollPosition.Y
         For Each node As ndTreeNode In children
-            node.SetBounds(0, y, Me.ClientSize.Width, node.Height)
+            node.SetBounds(0, y, NodeWidth(), node.Height)
             If node.Parent IsNot Me Then Me.Controls.Add(node)
             y += node.Height
         Next
@@ -150,9 +150,21 @@ Public Class ndTreeView
     Private Sub ndTreeView_Resize(ByVal sender As Object, ByVal e As System.EventArgs)
         If m_SuspendLayout Then Return
         For Each node As ndTreeNode In children
-            node.Width = Me.ClientSize.Width
+            node.Width = NodeWidth()
         Next
     End Sub
+
+    ''' <summary>
+    ''' Nodes span the client width, less the vertical scroll bar that their height will bring.
+    ''' </summary>
+    Private Function NodeWidth() As Integer
+        Dim height As Integer = 0
+        For Each node As ndTreeNode In children
+            height += node.Height
+        Next
+        If height > Me.ClientSize.Height AndAlso Not Me.VerticalScroll.Visible Then Return Me.ClientSize.Width - SystemInformation.VerticalScrollBarWidth
+        Return Me.ClientSize.Width
+    End Function
 
     ''' <summary>
     ''' A node became checked or unchecked: keep a single checked node and report the new one.

@@ -21,6 +21,7 @@ namespace PriviZoHost
             switch (args.Length > 0 ? args[0].ToLower() : "")
             {
                 case "rss": RssExample.Run(args); break;
+                case "controls": ControlsExample.Run(args); break;
                 default:
                     Console.Error.WriteLine("usage: PriviZoHost rss|record|controls|schedule|upload|sync [arguments]");
                     return 1;
