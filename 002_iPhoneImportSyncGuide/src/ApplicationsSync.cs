@@ -1,4 +1,6 @@
 using System;
+using System.Collections.Generic;
+using System.IO;
 
 namespace iPhoneImportSyncGuide
 {
@@ -14,5 +16,28 @@ namespace iPhoneImportSyncGuide
         public event EventHandler<SyncProgressEventArgs> SyncProgress;
         public event EventHandler<SyncCompletedEventArgs> SyncCompleted;
         #endregion
+        /// <summary>
+        /// tempFolder is the phone's Applications folder under phoneFolder (its /var/mobile);
+        /// tmpFolder receives each application's Info.plist under its .app name.
+        /// </summary>
+        public ApplicationsSync(string phoneFolder, string tmpFolder)
+        {
+            this.tempFolder = System.IO.Path.Combine(phoneFolder, "Applications");
+            this.tmpFolder = tmpFolder;
+        }
+
+        public bool Import()
+        {
+            return Util.Import(this, () =>
+            {
+                List<string> apps = new List<string>();
+                foreach (string app in Directory.GetDirectories(this.tempFolder, "*.app", SearchOption.AllDirectories))
+                {
+                    Util.CopyToTmp(Path.Combine(app, "Info.plist"), Path.Combine(this.tmpFolder, Path.GetFileName(app)));
+                    apps.Add(Path.GetFileNameWithoutExtension(app));
+                }
+                return apps;
+            }, null, this.SyncProgress, this.SyncCompleted);
+        }
     }
 }

@@ -18,6 +18,46 @@ namespace iPhoneImportSyncGuide
         public event EventHandler<SyncProgressEventArgs> SyncProgress;
         public event EventHandler<SyncCompletedEventArgs> SyncCompleted;
         #endregion
+        /// <summary>
+        /// phoneFolder holds the phone's files (its /var/mobile).
+        /// </summary>
+        public CalendarSync(string phoneFolder, string tmpFolder)
+        {
+            this.Calendar_Folder = System.IO.Path.Combine(phoneFolder, "Library/Calendar");
+            this.Calendar_DB = "Calendar.sqlitedb";
+            this.tmpFolder = tmpFolder;
+        }
+
+        /// <summary>
+        /// Reads the calendars with their events from the copy (one record per event) and stores
+        /// them with Util.Serialize in tmpFolder's Calendar.cache.
+        /// </summary>
+        public bool Import()
+        {
+            List<CalendarEntity> calendars = null;
+            return Util.Import(this, () =>
+            {
+                using (CalendarDB db = new CalendarDB(Util.CopyToTmp(System.IO.Path.Combine(this.Calendar_Folder, this.Calendar_DB), this.tmpFolder), 0))
+                {
+                    calendars = db.GetCalendars();
+                }
+                List<string> records = new List<string>();
+                foreach (CalendarEntity calendar in calendars)
+                {
+                    foreach (CalendarEventEntity ev in calendar.EventList)
+                    {
+                        records.Add(calendar.Title + ": " + ev.Name);
+                    }
+                }
+                return records;
+            }, () =>
+            {
+                if (!Util.Serialize(System.IO.Path.Combine(this.tmpFolder, "Calendar.cache"), calendars))
+                {
+                    throw new System.IO.IOException("Calendar.cache");
+                }
+            }, this.SyncProgress, this.SyncCompleted);
+        }
     }
 
     #region CalendarEntity
@@ -135,6 +175,124 @@ namespace iPhoneImportSyncGuide
             this.iPhoneVersion = iPhoneVersion;
             calendarConn = new SQLiteConnection("Data Source=" + dbFile + ";Version=3");
             calendarConn.Open();
+        }
+
+        public void Dispose()
+        {
+            if (calendarConn != null)
+            {
+                calendarConn.Dispose();
+                calendarConn = null;
+            }
+        }
+
+        /// <summary>
+        /// The calendars, each with its events in EventList.
+        /// </summary>
+        public List<CalendarEntity> GetCalendars()
+        {
+            List<CalendarEntity> calendars = new List<CalendarEntity>();
+            using (SQLiteCommand cmd = new SQLiteCommand("SELECT ROWID, store_id, title, read_only, color, hidden, color_is_display FROM Calendar ORDER BY ROWID", calendarConn))
+            using (SQLiteDataReader reader = cmd.ExecuteReader())
+            {
+                while (reader.Read())
+                {
+                    CalendarEntity calendar = new CalendarEntity();
+                    calendar.ID = Util.GetValue<int>(reader[0], 1);
+                    calendar.StoreID = Util.GetValue<int>(reader[1], 1);
+                    calendar.Title = Util.GetValue<string>(reader[2], "");
+                    calendar.ReadOnly = Util.GetValue<int>(reader[3], 0) != 0;
+                    string color = Util.GetValue<string>(reader[4], "");
+                    if (color.Length > 0)
+                    {
+                        calendar.Color = ColorTranslator.FromHtml(color);
+                    }
+                    calendar.Hidden = Util.GetValue<int>(reader[5], 0) != 0;
+                    calendar.ColorDisplay = Util.GetValue<int>(reader[6], 0) != 0;
+                    calendars.Add(calendar);
+                }
+            }
+            foreach (CalendarEntity calendar in calendars)
+            {
+                calendar.EventList = GetEvents(calendar.ID);
+            }
+            return calendars;
+        }
+
+        /// <summary>
+        /// Events of one calendar with their recurrence (frequency 1-4 for day, week, month,
+        /// year; RepeatTypes is frequency * 10 + interval) and alarms (trigger in seconds before
+        /// the start).
+        /// </summary>
+        private List<CalendarEventEntity> GetEvents(int calendarID)
+        {
+            List<CalendarEventEntity> events = new List<CalendarEventEntity>();
+            using (SQLiteCommand cmd = new SQLiteCommand("SELECT e.ROWID, e.summary, e.location, e.description, e.start_date, e.end_date, e.start_tz, e.all_day, e.orig_event_id, e.orig_start_date, r.frequency, r.interval, r.week_start, r.count, r.end_date, r.specifier, r.by_month_months FROM Event e LEFT JOIN Recurrence r ON r.event_id = e.ROWID WHERE e.calendar_id = @id ORDER BY e.start_date", calendarConn))
+            {
+                cmd.Parameters.AddWithValue("@id", calendarID);
+                using (SQLiteDataReader reader = cmd.ExecuteReader())
+                {
+                    while (reader.Read())
+                    {
+                        CalendarEventEntity ev = new CalendarEventEntity();
+                        ev.ID = Util.GetValue<int>(reader[0], 1);
+                        ev.Name = Util.GetValue<string>(reader[1], "");
+                        ev.Location = Util.GetValue<string>(reader[2], "");
+                        ev.Description = Util.GetValue<string>(reader[3], "");
+                        ev.TimeZone = Util.GetValue<string>(reader[6], "_float");
+                        ev.Start = ToPcTime(reader[4], ev.TimeZone);
+                        ev.End = ToPcTime(reader[5], ev.TimeZone);
+                        ev.IsAllDay = Util.GetValue<int>(reader[7], 0) != 0;
+                        ev.CalendarID = calendarID;
+                        ev.OrigEventID = Util.GetValue<int>(reader[8], 0);
+                        ev.OrigStartDate = Util.GetValue<long>(reader[9], 0);
+                        if (!(reader[10] is DBNull))
+                        {
+                            ev.Repeat = (RepeatTypes)(Util.GetValue<int>(reader[10], 0) * 10 + Util.GetValue<int>(reader[11], 1));
+                            ev.WeekStart = Util.GetValue<int>(reader[12], 1);
+                            ev.RepeatCount = Util.GetValue<int>(reader[13], 0);
+                            ev.RepeatForever = reader[14] is DBNull && ev.RepeatCount == 0;
+                            if (!(reader[14] is DBNull))
+                            {
+                                ev.EndRepeatDate = ToPcTime(reader[14], ev.TimeZone);
+                            }
+                            ev.Specifier = Util.GetValue<string>(reader[15], "");
+                            ev.By_month_months = Util.GetValue<int>(reader[16], 0);
+                        }
+                        events.Add(ev);
+                    }
+                }
+            }
+            foreach (CalendarEventEntity ev in events)
+            {
+                using (SQLiteCommand cmd = new SQLiteCommand("SELECT trigger FROM Alarm WHERE event_id = @id ORDER BY ROWID", calendarConn))
+                {
+                    cmd.Parameters.AddWithValue("@id", ev.ID);
+                    using (SQLiteDataReader reader = cmd.ExecuteReader())
+                    {
+                        if (reader.Read())
+                        {
+                            ev.Alert = true;
+                            ev.AlertBefore = -Util.GetValue<int>(reader[0], 0) / 60;
+                            if (reader.Read())
+                            {
+                                ev.ReAlertBefore = -Util.GetValue<int>(reader[0], 0) / 60;
+                            }
+                        }
+                    }
+                }
+            }
+            return events;
+        }
+
+        /// <summary>
+        /// The phone counts seconds from 2001-01-01 UTC; a "_float" time is wall-clock time and is
+        /// not moved into the local zone.
+        /// </summary>
+        private static DateTime ToPcTime(object value, string timeZone)
+        {
+            DateTime time = Util.GetPcTime(Util.GetValue<long>(value, 0), new DateTime(2001, 1, 1, 0, 0, 0, DateTimeKind.Utc));
+            return timeZone == "_float" ? DateTime.SpecifyKind(time, DateTimeKind.Unspecified) : time.ToLocalTime();
         }
     }
     #endregion CalendarDB

@@ -1,4 +1,5 @@
 using System;
+using System.Collections.Generic;
 using System.Data.SQLite;
 using System.Xml.XPath;
 using System.Windows;
@@ -131,5 +132,33 @@ namespace iPhoneImportSyncGuide
         public event EventHandler<SyncProgressEventArgs> SyncProgress;
         public event EventHandler<SyncCompletedEventArgs> SyncCompleted;
         #endregion
+        /// <summary>
+        /// phoneFolder holds the phone's files (its /var/mobile).
+        /// </summary>
+        public ClockSync(string phoneFolder, string tmpFolder)
+        {
+            this.mClockPlist = System.IO.Path.Combine(phoneFolder, "Library/Preferences/com.apple.mobiletimer.plist");
+            this.tmpFolder = tmpFolder;
+            this.clockTempPath = System.IO.Path.Combine(tmpFolder, "com.apple.mobiletimer.plist");
+        }
+
+        /// <summary>
+        /// Records are the dicts of the plist's arrays (alarms, world clocks), each named by its
+        /// first string.
+        /// </summary>
+        public bool Import()
+        {
+            return Util.Import(this, () =>
+            {
+                Util.CopyToTmp(this.mClockPlist, this.tmpFolder);
+                XPathNavigator plist = new XPathDocument(System.Xml.XmlReader.Create(new System.IO.StringReader(PriviZo.SDK.Utility.Common2.PropertyListToXML(this.clockTempPath)), new System.Xml.XmlReaderSettings { DtdProcessing = System.Xml.DtdProcessing.Ignore })).CreateNavigator();
+                List<string> records = new List<string>();
+                foreach (XPathNavigator dict in plist.Select("/plist/dict/array/dict"))
+                {
+                    records.Add(dict.Evaluate("string(string[1])").ToString());
+                }
+                return records;
+            }, null, this.SyncProgress, this.SyncCompleted);
+        }
     }
 }

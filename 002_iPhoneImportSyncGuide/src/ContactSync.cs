@@ -1,5 +1,4 @@
 using System;
-using ndTools.DataBaseUtility.vCard;
 using System.Data.SQLite;
 
 namespace iPhoneImportSyncGuide
@@ -13,6 +12,25 @@ namespace iPhoneImportSyncGuide
         public event EventHandler<SyncProgressEventArgs> SyncProgress;
         public event EventHandler<SyncCompletedEventArgs> SyncCompleted;
         #endregion
+        /// <summary>
+        /// phoneFolder holds the phone's files (its /var/mobile); the pictures' database is copied
+        /// with the contacts.
+        /// </summary>
+        public ContactSync(string phoneFolder, string tmpFolder)
+        {
+            this.Contact_DB = System.IO.Path.Combine(phoneFolder, "Library/AddressBook/AddressBook.sqlitedb");
+            this.ContactImage_DB = System.IO.Path.Combine(phoneFolder, "Library/AddressBook/AddressBookImages.sqlitedb");
+            this.tmpFolder = tmpFolder;
+        }
+
+        public bool Import()
+        {
+            return Util.Import(this, () =>
+            {
+                Util.CopyToTmp(this.ContactImage_DB, this.tmpFolder);
+                return Util.ReadCopy(this.Contact_DB, this.tmpFolder, "SELECT trim(ifnull(First, '') || ' ' || ifnull(Last, '')) FROM ABPerson ORDER BY ROWID");
+            }, null, this.SyncProgress, this.SyncCompleted);
+        }
     }
 
     /// <summary>

@@ -17,6 +17,20 @@ namespace iPhoneImportSyncGuide
         public event EventHandler<SyncCompletedEventArgs> SyncCompleted;
         #endregion
         /// <summary>
+        /// phoneFolder holds the phone's files (its /var/mobile).
+        /// </summary>
+        public SMSSync(string phoneFolder, string tmpFolder)
+        {
+            this.SMS_Folder = System.IO.Path.Combine(phoneFolder, "Library/SMS");
+            this.SMS_DB = "sms.db";
+            this.tmpFolder = tmpFolder;
+        }
+
+        public bool Import()
+        {
+            return Util.Import(this, () => Util.ReadCopy(System.IO.Path.Combine(this.SMS_Folder, this.SMS_DB), this.tmpFolder, "SELECT address FROM message ORDER BY ROWID"), null, this.SyncProgress, this.SyncCompleted);
+        }
+        /// <summary>
         /// Registered with SQLite as a one-argument scalar function named read, callable from
         /// message queries.
         /// </summary>

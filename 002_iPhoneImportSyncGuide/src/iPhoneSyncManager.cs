@@ -77,6 +77,21 @@ namespace iPhoneImportSyncGuide
 
         public event EventHandler<SyncProgressEventArgs> SyncProgress;
         public event EventHandler<SyncCompletedEventArgs> SyncCompleted;
+
+        /// <summary>
+        /// phoneFolder holds the phone's files (its /var/mobile).
+        /// </summary>
+        public NoteSync(string phoneFolder, string tmpFolder)
+        {
+            this.Note_Folder = Path.Combine(phoneFolder, "Library/Notes");
+            this.Note_DB = "notes.db";
+            this.tmpFolder = tmpFolder;
+        }
+
+        public bool Import()
+        {
+            return Util.Import(this, () => Util.ReadCopy(Path.Combine(this.Note_Folder, this.Note_DB), this.tmpFolder, "SELECT title FROM Note ORDER BY ROWID"), null, this.SyncProgress, this.SyncCompleted);
+        }
     }
 
     public partial class SyncManager
@@ -124,6 +139,59 @@ namespace iPhoneImportSyncGuide
         public void Import()
         {
             this.DoSync();
+        }
+
+        /// <summary>
+        /// Runs each item's Import in turn, relaying its events as SyncSub*; a Cancel set on a
+        /// main or sub progress stops the run.
+        /// </summary>
+        private void DoSync()
+        {
+            bool cancel = false;
+            EventHandler<SyncProgressEventArgs> progress = (sender, e) =>
+            {
+                if (this.SyncSubProgress != null)
+                {
+                    this.SyncSubProgress(sender, e);
+                }
+                cancel = cancel || e.Cancel;
+            };
+            EventHandler<SyncCompletedEventArgs> completed = (sender, e) =>
+            {
+                if (this.SyncSubCompleted != null)
+                {
+                    this.SyncSubCompleted(sender, e);
+                }
+            };
+            for (int i = 0; i < this.m_SyncList.Count && !cancel; i++)
+            {
+                SyncInterface item = this.m_SyncList[i];
+                SyncProgressEventArgs main = new SyncProgressEventArgs(i + 1, this.m_SyncList.Count, item.GetType().Name);
+                if (this.SyncMainProgress != null)
+                {
+                    this.SyncMainProgress(this, main);
+                }
+                cancel = main.Cancel;
+                if (cancel)
+                {
+                    break;
+                }
+                item.SyncProgress += progress;
+                item.SyncCompleted += completed;
+                try
+                {
+                    item.Import();
+                }
+                finally
+                {
+                    item.SyncProgress -= progress;
+                    item.SyncCompleted -= completed;
+                }
+            }
+            if (this.SyncMainCompleted != null)
+            {
+                this.SyncMainCompleted(this, new SyncCompletedEventArgs(cancel));
+            }
         }
 
     }

@@ -22,6 +22,7 @@ namespace PriviZoHost
             {
                 case "rss": RssExample.Run(args); break;
                 case "controls": ControlsExample.Run(args); break;
+                case "sync": SyncExample.Run(args); break;
                 default:
                     Console.Error.WriteLine("usage: PriviZoHost rss|record|controls|schedule|upload|sync [arguments]");
                     return 1;
