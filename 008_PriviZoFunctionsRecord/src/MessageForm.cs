@@ -55,7 +55,7 @@ namespace PriviZo.Functions.Record
         {
 
             MessageForm mf = new MessageForm(iResource);
-            mf.cb_DoNotBorther.Checked = mf.doNotBorther;
+            mf.cb_DoNotBorther.Checked = doNotBorther;
             mf.lblText.Text = message;
             // A null owner falls back to the parameterless ShowDialog.
             if (owner != null)

@@ -433,6 +433,7 @@ namespace PriviZo.Functions.Record {
 		public ProgressForm( ResourceInterface iReource ) {
 			ndResource = iReource;
 			InitializeComponent();
+			btn_minimize.Click += new EventHandler( delegate { this.WindowState = FormWindowState.Minimized; } );
 		}
 		#endregion
 

@@ -450,7 +450,8 @@ namespace PriviZo.Functions.Record
             // 
             // leftTreeImageList
             // 
-            this.leftTreeImageList.ImageStream = ((System.Windows.Forms.ImageListStreamer)(resources.GetObject("leftTreeImageList.ImageStream")));
+            this.leftTreeImageList.Images.Add((System.Drawing.Image)(resources.GetObject("speaker.png")));
+            this.leftTreeImageList.Images.Add((System.Drawing.Image)(resources.GetObject("speaker.png")));
             this.leftTreeImageList.TransparentColor = System.Drawing.Color.Transparent;
             this.leftTreeImageList.Images.SetKeyName(0, "speaker.png");
             this.leftTreeImageList.Images.SetKeyName(1, "speaker.png");

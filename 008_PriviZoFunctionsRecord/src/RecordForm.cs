@@ -87,6 +87,11 @@ namespace PriviZo.Functions.Record
             ndMobile = Mobile;
             ndResource = iResource;
             InitializeComponent();           
+
+            //绑定按钮事件
+            btn_close.Click += new EventHandler(delegate { this.Close(); });
+            btn_exit.Click += new EventHandler(delegate { this.Close(); });
+            btn_minimize.Click += new EventHandler(delegate { this.WindowState = FormWindowState.Minimized; });
         }
         #endregion
         #region 界面初始化
@@ -206,7 +211,7 @@ namespace PriviZo.Functions.Record
             btnSelectAll.Text = ndResource.Language.GetString("Common.Button.SelectAll");
             lvVoiceMemos.Columns["createtime"].Text = ndResource.Language.GetString("Record.Columns.CreateTime");
             lvVoiceMemos.Columns["duration"].Text = ndResource.Language.GetString("Record.Columns.Duration");
-            lvSpeakEasy.Columns["filesize"].Text = ndResource.Language.GetString("Record.Columns.FileSize");
+            lvVoiceMemos.Columns["filesize"].Text = ndResource.Language.GetString("Record.Columns.FileSize");
             lvVoiceMemos.Columns["category"].Text = ndResource.Language.GetString("Record.Columns.Category");
             // SpeakEasy 独有的列
             lvSpeakEasy.Columns["name"].Text = ndResource.Language.GetString("Record.Columns.Name");
@@ -1827,7 +1832,7 @@ namespace PriviZo.Functions.Record
         private void lvVoiceMemos_ColumnClick(object sender, ColumnClickEventArgs e)
         {
             //根据大小排序
-            if (e.Column == 1)
+            if (e.Column == 2)
             {
                 Common.ListViewSort(e.Column, sender as ListView, false, new ListViewItemCompareDelegate((x, y) =>
                 {
