@@ -32,7 +32,9 @@ Namespace Global.PriviZo.Windows.Drawing
             If m.Left + m.Right >= w OrElse m.Top + m.Bottom >= h OrElse m.Left + m.Right > dest.Width OrElse m.Top + m.Bottom > dest.Height Then
                 m = Padding.Empty
             End If
-            Dim src As Bitmap = If(TryCast(img, Bitmap), New Bitmap(img))
+            ' Pieces are cut from a 32-bit copy: libgdiplus cuts 1-bit images wrongly off byte bounds.
+            Dim src As Bitmap = TryCast(img, Bitmap)
+            If src Is Nothing OrElse src.PixelFormat <> PixelFormat.Format32bppArgb Then src = New Bitmap(img)
             Dim oldMode As InterpolationMode = g.InterpolationMode
             Dim oldOffset As PixelOffsetMode = g.PixelOffsetMode
             g.InterpolationMode = InterpolationMode.NearestNeighbor

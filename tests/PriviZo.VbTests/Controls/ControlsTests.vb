@@ -176,6 +176,20 @@ Namespace Controls
             Assert.Equal(Color.Red.ToArgb(), centre())
         End Sub
 
+        <Fact>
+        Public Sub SplitImageCoversTheWholeButton()
+            ' A 1-bit image (all black) cut off byte bounds, as the plug-ins' skins are.
+            Dim btn As New ndButton() With {.Size = New Size(73, 26), .ndSplit = "3,3,3,3",
+                .ndImageMouseLeave = New Bitmap(24, 24, Imaging.PixelFormat.Format1bppIndexed)}
+            Using img As Bitmap = Render(btn)
+                For x As Integer = 0 To 72
+                    For y As Integer = 0 To 25
+                        Assert.Equal(Color.Black.ToArgb(), img.GetPixel(x, y).ToArgb())
+                    Next
+                Next
+            End Using
+        End Sub
+
     End Class
 
 End Namespace
