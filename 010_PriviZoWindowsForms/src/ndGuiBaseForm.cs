@@ -1,6 +1,7 @@
 using System;
 using System.ComponentModel;
 using System.Drawing;
+using System.Drawing.Imaging;
 using System.Windows.Forms;
 
 namespace PriviZo.Windows.Forms
@@ -125,12 +126,19 @@ namespace PriviZo.Windows.Forms
             int[] sy = { 0, t, image.Height - b, image.Height };
             int[] dx = { dest.Left, dest.Left + l, dest.Right - r, dest.Right };
             int[] dy = { dest.Top, dest.Top + t, dest.Bottom - b, dest.Bottom };
+            Bitmap source = image as Bitmap ?? new Bitmap(image);
             for (int row = 0; row < 3; row++)
                 for (int col = 0; col < 3; col++)
-                    g.DrawImage(image,
-                        Rectangle.FromLTRB(dx[col], dy[row], dx[col + 1], dy[row + 1]),
-                        Rectangle.FromLTRB(sx[col], sy[row], sx[col + 1], sy[row + 1]),
-                        GraphicsUnit.Pixel);
+                {
+                    Rectangle part = Rectangle.FromLTRB(sx[col], sy[row], sx[col + 1], sy[row + 1]);
+                    if (part.Width <= 0 || part.Height <= 0)
+                        continue;
+                    // Each piece is cut out first: libgdiplus stretches a source rectangle wrongly.
+                    using (Bitmap piece = source.Clone(part, PixelFormat.Format32bppArgb))
+                        g.DrawImage(piece, Rectangle.FromLTRB(dx[col], dy[row], dx[col + 1], dy[row + 1]));
+                }
+            if (source != image)
+                source.Dispose();
         }
     }
 }

@@ -21,6 +21,7 @@ namespace PriviZoHost
             switch (args.Length > 0 ? args[0].ToLower() : "")
             {
                 case "rss": RssExample.Run(args); break;
+                case "record": RecordExample.Run(args); break;
                 case "upload": UploadExample.Run(args); break;
                 case "controls": ControlsExample.Run(args); break;
                 case "sync": SyncExample.Run(args); break;
