@@ -128,8 +128,9 @@ Public Class ndTreeView
         If m_LastSelectedNode IsNot Nothing AndAlso Not children.Contains(m_LastSelectedNode) Then m_LastSelectedNode = Nothing
         m_SuspendLayout = True
         Dim y As Integer = Me.AutoScrollPosition.Y
+        Dim width As Integer = NodeWidth()
         For Each node As ndTreeNode In children
-            node.SetBounds(0, y, NodeWidth(), node.Height)
+            node.SetBounds(0, y, width, node.Height)
             If node.Parent IsNot Me Then Me.Controls.Add(node)
             y += node.Height
         Next
@@ -149,8 +150,9 @@ Public Class ndTreeView
 
     Private Sub ndTreeView_Resize(ByVal sender As Object, ByVal e As System.EventArgs)
         If m_SuspendLayout Then Return
+        Dim width As Integer = NodeWidth()
         For Each node As ndTreeNode In children
-            node.Width = NodeWidth()
+            node.Width = width
         Next
     End Sub
 
