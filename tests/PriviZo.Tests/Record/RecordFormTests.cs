@@ -53,6 +53,7 @@ namespace PriviZo.Tests.Record
         {
             if (!form.IsDisposed) form.Dispose();
             Directory.Delete(root, true);
+            Environment.SetEnvironmentVariable("PRIVIZO_PHONE_ROOT", null);
         }
 
         string Local(string phonePath) { return root + phonePath; }
