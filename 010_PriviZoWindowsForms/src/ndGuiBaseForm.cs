@@ -1,6 +1,7 @@
 using System;
 using System.ComponentModel;
 using System.Drawing;
+using System.Drawing.Drawing2D;
 using System.Drawing.Imaging;
 using System.Windows.Forms;
 
@@ -126,7 +127,15 @@ namespace PriviZo.Windows.Forms
             int[] sy = { 0, t, image.Height - b, image.Height };
             int[] dx = { dest.Left, dest.Left + l, dest.Right - r, dest.Right };
             int[] dy = { dest.Top, dest.Top + t, dest.Bottom - b, dest.Bottom };
-            Bitmap source = image as Bitmap ?? new Bitmap(image);
+            // Pieces are cut from a 32-bit copy and stretched without smoothing: libgdiplus
+            // samples past a piece's edges otherwise.
+            Bitmap source = image as Bitmap;
+            if (source == null || source.PixelFormat != PixelFormat.Format32bppArgb)
+                source = new Bitmap(image);
+            InterpolationMode oldMode = g.InterpolationMode;
+            PixelOffsetMode oldOffset = g.PixelOffsetMode;
+            g.InterpolationMode = InterpolationMode.NearestNeighbor;
+            g.PixelOffsetMode = PixelOffsetMode.Half;
             for (int row = 0; row < 3; row++)
                 for (int col = 0; col < 3; col++)
                 {
@@ -139,6 +148,8 @@ namespace PriviZo.Windows.Forms
                 }
             if (source != image)
                 source.Dispose();
+            g.InterpolationMode = oldMode;
+            g.PixelOffsetMode = oldOffset;
         }
     }
 }
