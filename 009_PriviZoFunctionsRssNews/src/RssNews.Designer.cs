@@ -171,7 +171,7 @@ namespace PriviZo.Functions.RssNews
             // 
             // imgListIcons
             // 
-            this.imgListIcons.ImageStream = ((System.Windows.Forms.ImageListStreamer)(resources.GetObject("imgListIcons.ImageStream")));
+            this.imgListIcons.Images.AddRange(new System.Drawing.Image[] { new System.Drawing.Bitmap(16, 16), new System.Drawing.Bitmap(16, 16), new System.Drawing.Bitmap(16, 16), new System.Drawing.Bitmap(16, 16), new System.Drawing.Bitmap(16, 16) });
             this.imgListIcons.TransparentColor = System.Drawing.Color.Transparent;
             this.imgListIcons.Images.SetKeyName(0, "iphone");
             this.imgListIcons.Images.SetKeyName(1, "FolderClose");

@@ -11,7 +11,6 @@ using PriviZo.SDK.Utility;
 using PriviZo.Windows.Forms;
 using PriviZo.Functions.RssNews.RssUtility;
 using PriviZo.Mobile.iPhone;
-using PriviZo.Functions.Theme;
 
 namespace PriviZo.Functions.RssNews
 {
@@ -352,7 +351,7 @@ namespace PriviZo.Functions.RssNews
 
         private void lvChannel_ItemSelectionChanged(object sender, ListViewItemSelectionChangedEventArgs e)
         {
-            if (e.ItemIndex < -1)
+            if (e.ItemIndex > -1)
             {
                 currentChannelSelectIndex = e.ItemIndex;
             }
@@ -532,11 +531,8 @@ namespace PriviZo.Functions.RssNews
             if (currentChannels != null && this.lvChannel.SelectedItems.Count > 0)
             {
                 string Link = ((Channel)this.lvChannel.SelectedItems[0].Tag).Link;
-                Process myProcess = new Process();
-                // The link is wrapped in quotes and any inner quote becomes %22, so the whole URL
-                // reaches the browser as a single argument. A null link becomes an empty string.
-                myProcess.StartInfo = new ProcessStartInfo("iexplore.exe", "\"" + (Link ?? string.Empty).Replace("\"", "%22") + "\"");
-                myProcess.Start();
+                // The link opens in the system's default browser. A null link becomes an empty string.
+                Process.Start(Link ?? string.Empty);
             }
         }
 

@@ -268,7 +268,7 @@ namespace PriviZo.Functions.RssNews
 
                     #region "初始化界面"
                     rssTip = new RssLoadingTip(ndResource);
-                    ShowWindow(rssTip.Handle, 4);
+                    rssTip.Show();
                     rssTip.Reload();
                     rssTip.SetText(ndResource.Language.GetString("RssNews.Tip.Checking"), 0);
                     // Pumps the message queue so the tip paints before the blocking feed download
@@ -296,11 +296,29 @@ namespace PriviZo.Functions.RssNews
             }
             catch
             {
+                isLoading = false;
             }
+        }
+
+        /// <summary>
+        /// The feed and the old-news cleanup raise their events on their own threads; the tips and
+        /// the summary window belong to the thread that made them in Download, so the handler is
+        /// run there (through rssNews) and true returned.
+        /// </summary>
+        private static bool OnWindowThread(Delegate handler, params object[] args)
+        {
+            if (rssNews != null && rssNews.InvokeRequired)
+            {
+                rssNews.Invoke(handler, args);
+                return true;
+            }
+            return false;
         }
 
         static void rssFile_DeleteFinish()
         {
+            if (OnWindowThread(new RssFileManage.DeleteFinishHandler(rssFile_DeleteFinish)))
+                return;
             try
             {
                 if (rssTipUpload != null)
@@ -320,6 +338,8 @@ namespace PriviZo.Functions.RssNews
 
         static void rssFile_DeleteProgress(string channel, string file)
         {
+            if (OnWindowThread(new RssFileManage.DeleteProgressHandler(rssFile_DeleteProgress), channel, file))
+                return;
             try
             {
                 // The delete tip is created on the first callback after feed_ReadFinish arms the
@@ -327,7 +347,7 @@ namespace PriviZo.Functions.RssNews
                 if (isDeleteProgressFirst)
                 {
                     rssTipDelete = new RssLoadingTip(ndResource);
-                    ShowWindow(rssTipDelete.Handle, 4);
+                    rssTipDelete.Show();
                     rssTipDelete.SetText(ndResource.Language.GetString("RssNews.Tip.CheckOldNews"), 0);
                     rssTipDelete.Reload();
                     isDeleteProgressFirst = false;
@@ -352,6 +372,8 @@ namespace PriviZo.Functions.RssNews
 
         static void feed_ReadProgress(string siteName, string channelName, int currentCount, int totalCount, string subTitle, int subCount, int subTotalCount, int type)
         {
+            if (OnWindowThread(new Feed.FeedReadProgressHandler(feed_ReadProgress), siteName, channelName, currentCount, totalCount, subTitle, subCount, subTotalCount, type))
+                return;
             try
             {
                 if (rssTip != null)
@@ -401,6 +423,8 @@ namespace PriviZo.Functions.RssNews
 
         static void feed_ReadFinish(Sites sites, int updateCount, int timeOutCount, int noUpdateCount)
         {
+            if (OnWindowThread(new Feed.FeedReadFinishHandler(feed_ReadFinish), sites, updateCount, timeOutCount, noUpdateCount))
+                return;
             // Shows the summary. Then, if there are updates and the user agrees, it uploads the
             // news, deletes expired news on the phone, saves the site state and clears the cache.
             try
@@ -524,7 +548,7 @@ namespace PriviZo.Functions.RssNews
                 if (isUploadProgressFirst)
                 {
                     rssTipUpload = new RssLoadingTip(ndResource);
-                    ShowWindow(rssTipUpload.Handle, 4);
+                    rssTipUpload.Show();
                     rssTipUpload.SetText("", 0);
                     rssTipUpload.Reload();
                     isUploadProgressFirst = false;

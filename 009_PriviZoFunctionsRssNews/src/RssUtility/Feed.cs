@@ -10,7 +10,6 @@ using System.Text.RegularExpressions;
 using System.IO;
 using PriviZo.Mobile.iPhone;
 using System.Windows.Forms;
-using PriviZo.ndSQLite;
 using System.Drawing;
 namespace PriviZo.Functions.RssNews.RssUtility
 {
@@ -21,6 +20,17 @@ namespace PriviZo.Functions.RssNews.RssUtility
         private int singleNewsSize = 0;
         public Feed()
         {
+        }
+
+        /// <summary>
+        /// Progress types above those of reading: 1, 2 and 3 report reading, WriteDb the old news
+        /// written to the database (15), ChannelNoUpdate an unbooked channel removed (16).
+        /// </summary>
+        public enum enmReadProgressType
+        {
+            RuleTemp = 14,
+            WriteDb = 15,
+            ChannelNoUpdate = 16
         }
 
         public Sites FullSite
@@ -653,7 +663,10 @@ namespace PriviZo.Functions.RssNews.RssUtility
                             Image image = PriviZo.Functions.ImageEdit.ImageManage.ZoonInByWeidth(Folder.TempFolder + fileName, 280);
                                 
                             Size imageInfo = image.Size;
-                            image.Save(channelPath + replaceImageUrl, System.Drawing.Imaging.ImageFormat.Jpeg);
+                            using (FileStream imageFile = File.Create(channelPath + replaceImageUrl))
+                            {
+                                image.Save(imageFile, System.Drawing.Imaging.ImageFormat.Jpeg);
+                            }
 
                             image.Dispose();
 
@@ -734,7 +747,7 @@ namespace PriviZo.Functions.RssNews.RssUtility
                             }
                             else
                             {
-                                if (!chanelDic.ContainsKey(parts[0]))
+                                if (!chanelDic.ContainsKey(parts[3].Trim()))
                                 {
                                     chanelDic.Add(parts[3].Trim(), new RssUtility.Channel(parts[2], parts[3]));
                                 }

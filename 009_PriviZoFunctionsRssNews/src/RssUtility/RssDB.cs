@@ -106,7 +106,7 @@ namespace PriviZo.Functions.RssNews.RssUtility
                     {
                         if (!iphone.DownFromPhone(rssDBOnPhone, mstrRssTempDB))
                         {
-                            bRet = false;
+                            return false;
                         }
                     }
                     else//没有就新建一个
