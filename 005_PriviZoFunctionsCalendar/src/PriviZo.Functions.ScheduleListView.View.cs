@@ -437,6 +437,7 @@ namespace PriviZo.Functions.Calendar
 
         void AddCreated(ScheduleItemCreateEventArgs args)
         {
+            this.isMoveSelectArea = false;
             if (!args.Cancel && args.Item != null)
             {
                 this.m_itemList.Add(args.Item);

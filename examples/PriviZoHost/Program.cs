@@ -20,6 +20,7 @@ namespace PriviZoHost
         {
             switch (args.Length > 0 ? args[0].ToLower() : "")
             {
+                case "schedule": ScheduleExample.Run(args); break;
                 case "rss": RssExample.Run(args); break;
                 case "record": RecordExample.Run(args); break;
                 case "upload": UploadExample.Run(args); break;
