@@ -151,8 +151,8 @@ Public Class InstallForm
 
             ' SHCNE_ASSOCCHANGED makes Explorer reload file associations and icons. Without it,
             ' new verbs and icons may not appear until the shell refreshes. FLUSHNOWAIT returns
-            ' without waiting for that refresh.
-            SHChangeNotify(SHCNE_ASSOCCHANGED, SHCNF_FLUSHNOWAIT, Nothing, Nothing)
+            ' without waiting for that refresh. Only Windows has that shell to notify.
+            If Environment.OSVersion.Platform = PlatformID.Win32NT Then SHChangeNotify(SHCNE_ASSOCCHANGED, SHCNF_FLUSHNOWAIT, Nothing, Nothing)
             If showMessage Then
                 MessageBox.Show(Language.GetString("Install.Message.SignSuccess"), Language.GetString("Common.Message.Info"), MessageBoxButtons.OK, MessageBoxIcon.Information)
             End If
@@ -188,7 +188,7 @@ Public Class InstallForm
             Registry.ClassesRoot.DeleteSubKey("PxlPackage File", False)
             Registry.ClassesRoot.DeleteSubKey(".deb", False)
             Registry.ClassesRoot.DeleteSubKey(".pxl", False)
-            SHChangeNotify(SHCNE_ASSOCCHANGED, SHCNF_FLUSHNOWAIT, Nothing, Nothing)
+            If Environment.OSVersion.Platform = PlatformID.Win32NT Then SHChangeNotify(SHCNE_ASSOCCHANGED, SHCNF_FLUSHNOWAIT, Nothing, Nothing)
         Catch ex As Exception
             MessageBox.Show(Language.GetString("Common.Message.CancelFail") + vbCrLf + vbCrLf + ex.Message, Language.GetString("Common.Message.Info"), MessageBoxButtons.OK, MessageBoxIcon.Information)
         End Try
