@@ -50,7 +50,8 @@ Public Class InstallForm
     '----------------------------------------------------------
     Sub iPhone_Connect(ByVal sender As Object, ByVal args As NotificationMessage)
         ' Argument 0 is the verb (/install or /uninstall) and argument 1 is the package path. Both
-        ' are trimmed and lowercased before use. Any other verb, including the /view written into
+        ' are trimmed; the verb is lowercased (the path keeps its case for case-sensitive file
+        ' systems). Any other verb, including the /view written into
         ' the registry, does nothing, and the form simply closes.
         If args.Message = ConnectNotificationMessage.Connected Then
             If My.Application.CommandLineArgs.Count > 0 Then
@@ -58,7 +59,7 @@ Public Class InstallForm
                     ' The path's extension decides the handler. A .deb file given with /uninstall
                     ' is ignored, which matches the missing uninstall verb for .deb in
                     ' RegisterPxlFile.
-                    Dim softPath As String = My.Application.CommandLineArgs(1).Trim.ToLower
+                    Dim softPath As String = My.Application.CommandLineArgs(1).Trim
                     Dim softType As enmSoftType = GetSoftType(softPath)
                     Dim [option] As String = My.Application.CommandLineArgs(0).Trim.ToLower
                     If [option] = "/install" Then

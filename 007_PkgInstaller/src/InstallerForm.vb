@@ -18,9 +18,9 @@ Public Class PkgInfoForm
 
         If My.Application.CommandLineArgs.Count > 0 Then
             Try
-                ' The path comes from the second command-line argument, trimmed and lowercased. If
+                ' The path comes from the second command-line argument, trimmed (keeping its case). If
                 ' it is absent, m_pxlfile stays empty and ViewInfo shows nothing.
-                m_pxlfile = My.Application.CommandLineArgs(1).Trim.ToLower()
+                m_pxlfile = My.Application.CommandLineArgs(1).Trim()
             Catch ex As Exception
             End Try
 
