@@ -86,7 +86,7 @@ namespace PriviZo.Functions.RssNews
             this.ndGuiBackground = Resources.background_white;
             this.ndSplit = "140,60,20,55";
             this.ShowInTaskbar = false;
-            this.StartPosition = FormStartPosition.CenterParent;
+            this.StartPosition = FormStartPosition.CenterScreen;
             this.ResumeLayout(false);
         }
 

@@ -77,6 +77,7 @@ namespace PriviZo.Functions.RssNews
         public void LoadText(string text)
         {
             txtNews.Text = text;
+            txtNews.Select(0, 0);
             this.Visible = true;
             this.BringToFront();
         }
