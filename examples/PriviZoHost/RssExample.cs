@@ -23,6 +23,12 @@ namespace PriviZoHost
                 return;
             }
             entryType.GetMethod("BeginCheck").Invoke(entry, null);
+            // "rss cleanlinks": the shell's call that drops rss.db rows whose news file is gone.
+            if (args.Length > 1 && args[1] == "cleanlinks")
+            {
+                Console.WriteLine("DeleteRssDBEmptyLink: " + entryType.GetMethod("DeleteRssDBEmptyLink").Invoke(entry, null));
+                return;
+            }
             Form form = entry.OpenTargetForm();
             if (!form.IsDisposed && !entry.Model)
                 Application.Run(form);
