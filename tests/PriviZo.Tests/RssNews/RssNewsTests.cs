@@ -40,7 +40,7 @@ namespace PriviZo.Tests.RssNews
                 + Item("Fresh", r, "&lt;p&gt;Fresh news&lt;/p&gt;&lt;img src=\"http://news.example/feeds/i.png\" alt=\"i\"&gt;")
                 + Item("Old", old, "Old news") + Item("Empty", r, "") + "</channel></rss>");
             File.Copy(Data + "/channels/Site A/7_Alpha/NdImages/p.png", Data + "/feeds/i.png");
-            Write(Root + "/lang.txt", "RssNews.Tip.ComeOut={0} updated, {1} timed out, {2} unchanged\nRssLatestNews.Channel=Channel: ");
+            Write(Root + "/lang.txt", "RssNews.Tip.ComeOut={0} updated, {1} timed out, {2} unchanged\nRssLatestNews.Channel=Channel:");
             Environment.SetEnvironmentVariable("PRIVIZO_PHONE_ROOT", Phone);
             server = new NewsServer.NewsServer(Data);
             WebRequest.DefaultWebProxy = new WebProxy("http://127.0.0.1:" + server.Start(0));
@@ -199,7 +199,7 @@ namespace PriviZo.Tests.RssNews
             Write(Path.Combine(Phone, News + "Mine/Kept") + fresh, "x");
             Write(Path.Combine(Phone, News + "Mine/Gone") + fresh, "x");
             Write(Path.Combine(Phone, "private/var/mobile/Library/Preferences/PandaReader/rsslocalorder.ini"),
-                "order\r\n1`x`Kept`http://kept/rss`y\r\n");
+                "order\r\n1`x`Dup`http://dup/rss`y\r\n2`x`Dup`http://dup/rss`y\r\n3`x`Kept`http://kept/rss`y\r\n");
 
             StaticCheckClass.BeginCheck(false);
             StaticCheckClass.Download();
@@ -218,7 +218,7 @@ namespace PriviZo.Tests.RssNews
             Assert.Equal(1, Rows("type='Alpha' and source='Site A' and filename like 'Site A/Alpha/First story(%'"));
             Assert.Equal(1, Rows("type='Feed' and filename like 'Mine/Feed/Fresh(%'"));
             Assert.Equal(3, Rows("1=1"));
-            Assert.Contains("Channel: Mine", StaticCheckClass.rssNews.Controls.Find("txtNews", false)[0].Text);
+            Assert.Contains("Channel:Mine", StaticCheckClass.rssNews.Controls.Find("txtNews", false)[0].Text);
             Assert.True(StaticCheckClass.rssNews.Visible);
         }
 
