@@ -95,4 +95,22 @@ Partial Public Class CProcDataObject
         End If
     End Sub
 
+    ''' <summary>
+    ''' Each dragged file or folder (FileDrop) becomes a shell item of DragList; valid when there is
+    ''' at least one.
+    ''' </summary>
+    Private Sub ProcessNetDataObject(ByVal obj As System.Windows.Forms.IDataObject)
+        If obj Is Nothing OrElse Not obj.GetDataPresent(DataFormats.FileDrop) Then Exit Sub
+        Dim files() As String = TryCast(obj.GetData(DataFormats.FileDrop), String())
+        If files Is Nothing Then Exit Sub
+        For Each file As String In files
+            m_Draglist.Add(New PriviZo.CShItem(file))
+        Next
+        m_IsValid = m_Draglist.Count > 0
+    End Sub
+
+    Private Sub ProcessCOMIDataObject(ByVal obj As ShellDll.IDataObject)
+        ProcessNetDataObject(obj)
+    End Sub
+
 End Class

@@ -8,6 +8,18 @@ Partial Class ExpTree
 
     Friend WithEvents tv1 As System.Windows.Forms.TreeView
 
+    Private Sub InitializeComponent()
+        Me.tv1 = New System.Windows.Forms.TreeView
+        Me.SuspendLayout()
+        Me.tv1.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.tv1.HideSelection = False
+        Me.tv1.Name = "tv1"
+        Me.Controls.Add(Me.tv1)
+        Me.Name = "ExpTree"
+        Me.Size = New System.Drawing.Size(200, 300)
+        Me.ResumeLayout(False)
+    End Sub
+
 #End Region
 
 End Class

@@ -79,6 +79,13 @@ Public Class ExpTree
     ''' <remarks></remarks>
     <Category("Options"), DefaultValue(True), Description("Allow Collapse of Root Item."), Browsable(True)> _
     Public Property ShowRootLines As Boolean
+        Get
+            Return tv1.ShowRootLines
+        End Get
+        Set(ByVal value As Boolean)
+            tv1.ShowRootLines = value
+        End Set
+    End Property
 #End Region
 
 #Region "StartupDirectory"
@@ -92,11 +99,33 @@ Public Class ExpTree
     Dim m_StartUpDirectory As StartDir = StartDir.Desktop
     <Category("Options"), DefaultValue(StartDir.Desktop), Description("Sets the Initial Directory of the Tree"), Browsable(True)> _
     Public Property StartUpDirectory() As StartDir
+        Get
+            Return m_StartUpDirectory
+        End Get
+        Set(ByVal value As StartDir)
+            If value = m_StartUpDirectory Then Exit Property
+            m_StartUpDirectory = value
+            RaiseEvent StartUpDirectoryChanged(value)
+        End Set
+    End Property
 #End Region
 
 #Region "RootItem"
     <Browsable(False)> _
     Public Property RootItem() As CShItem
+        Get
+            If Root Is Nothing Then Return Nothing
+            Return CType(Root.Tag, CShItem)
+        End Get
+        Set(ByVal value As CShItem)
+            tv1.BeginUpdate()
+            tv1.Nodes.Clear()
+            Root = MakeNode(value)
+            tv1.Nodes.Add(Root)
+            Root.Expand()
+            tv1.EndUpdate()
+        End Set
+    End Property
 #End Region
 
 #Region "SelectedItem"
@@ -108,6 +137,11 @@ Public Class ExpTree
     ''' <remarks></remarks>
     <Browsable(False)> _
     Public ReadOnly Property SelectedItem() As CShItem
+        Get
+            If tv1.SelectedNode Is Nothing Then Return Nothing
+            Return CType(tv1.SelectedNode.Tag, CShItem)
+        End Get
+    End Property
 #End Region
 
 #Region "Constructors/Initialisation"
@@ -165,6 +199,43 @@ Public Class ExpTree
 
 #End Region
 
+#Region "Tree"
+
+    Private Sub OnStartUpDirectoryChanged(ByVal newDir As StartDir)
+        RootItem = New CShItem(CType(newDir, Environment.SpecialFolder))
+    End Sub
+
+    ''' <summary>
+    ''' A folder with sub folders gets one empty child, so it shows as expandable until it is
+    ''' opened.
+    ''' </summary>
+    Private Function MakeNode(ByVal item As CShItem) As TreeNode
+        Dim node As New TreeNode(item.DisplayName)
+        node.Tag = item
+        node.ImageIndex = SystemImageListManager.GetIconIndex(item, False)
+        node.SelectedImageIndex = SystemImageListManager.GetIconIndex(item, True)
+        If item.HasSubFolders Then node.Nodes.Add(New TreeNode(" : "))
+        Return node
+    End Function
+
+    Private Sub tv1_BeforeExpand(ByVal sender As Object, ByVal e As TreeViewCancelEventArgs) Handles tv1.BeforeExpand
+        If e.Node.Nodes.Count <> 1 OrElse e.Node.Nodes(0).Tag IsNot Nothing Then Exit Sub
+        Me.Cursor = Cursors.WaitCursor
+        tv1.BeginUpdate()
+        e.Node.Nodes.Clear()
+        For Each item As CShItem In CType(e.Node.Tag, CShItem).GetDirectories(m_showHiddenFolders)
+            e.Node.Nodes.Add(MakeNode(item))
+        Next
+        tv1.EndUpdate()
+        Me.Cursor = Cursors.Default
+    End Sub
+
+    Private Sub tv1_AfterSelect(ByVal sender As Object, ByVal e As TreeViewEventArgs) Handles tv1.AfterSelect
+        If EnableEventPost Then RaiseEvent ExpTreeNodeSelected(CType(e.Node.Tag, CShItem))
+    End Sub
+
+#End Region
+
 #Region "Main Tree OnNodeSelect EvntPassthroughs"
     Private Sub DragWrapper_ShDragEnter(ByVal Draglist As ArrayList, ByVal pDataObj As IntPtr, ByVal grfKeyState As Integer, ByVal pdwEffect As Integer)
 
@@ -177,5 +248,12 @@ Public Class ExpTree
 
     <Browsable(True)> _
     Public Property BorderStyle As BorderStyle
+        Get
+            Return tv1.BorderStyle
+        End Get
+        Set(ByVal value As BorderStyle)
+            tv1.BorderStyle = value
+        End Set
+    End Property
 
 End Class

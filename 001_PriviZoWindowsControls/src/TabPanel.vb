@@ -37,6 +37,7 @@ Public Class TabPanel
         ' bar it gets 200 x 76.
         m_HostPanel.Location = New Point(0, m_TabBar.Height)
         m_HostPanel.Size = New Size(Me.ClientSize.Width, Me.ClientSize.Height - m_TabBar.Height)
+        m_HostPanel.Anchor = AnchorStyles.Top Or AnchorStyles.Bottom Or AnchorStyles.Left Or AnchorStyles.Right
 
         m_Pages = New TabPanelPageCollection(Me)
     End Sub
@@ -77,8 +78,34 @@ Public Class TabPanel
     End Property
 
     Public Property SelectedPage() As TabPanelPage
+        Get
+            If m_nIndexSelected < 0 Then Return Nothing
+            Return m_Pages(m_nIndexSelected)
+        End Get
+        Set(ByVal value As TabPanelPage)
+            SelectedIndex = m_Pages.IndexOf(value)
+        End Set
+    End Property
 
+    ''' <summary>
+    ''' -1 when there is no page. Shows the selected page's object and hides the others.
+    ''' </summary>
     Public Property SelectedIndex As Integer
+        Get
+            Return m_nIndexSelected
+        End Get
+        Set(ByVal value As Integer)
+            If value < -1 OrElse value >= m_Pages.Count Then Throw New ArgumentOutOfRangeException("SelectedIndex")
+            Dim changed As Boolean = value <> m_nIndexSelected
+            m_nIndexSelected = value
+            For i As Integer = 0 To m_Pages.Count - 1
+                m_Pages(i).Selected = (i = value)
+                m_Pages(i).Visible = (i = value)
+            Next
+            m_TabBar.CaculateTabSize()
+            If changed Then RaiseEvent SelectedPageChanged(Me, EventArgs.Empty)
+        End Set
+    End Property
 
     Public Class HostPanel
         Inherits Panel
@@ -105,6 +132,48 @@ Public Class TabPanel
     ''' </summary>
     Private Sub TitleChanged(ByVal sender As Object, ByVal e As EventArgs)
         m_TabBar.CaculateTabSize()
+    End Sub
+
+    ''' <summary>
+    ''' Called by the collection once the page is in it at index: a form loses its frame and
+    ''' fills the host panel; the new page is selected.
+    ''' </summary>
+    Friend Sub AttachPage(ByVal page As TabPanelPage, ByVal index As Integer)
+        page.TabPanel = Me
+        Dim ctrl As Control = TryCast(page.PageForm, Control)
+        If ctrl IsNot Nothing Then
+            If TypeOf ctrl Is Form Then
+                CType(ctrl, Form).TopLevel = False
+                CType(ctrl, Form).FormBorderStyle = FormBorderStyle.None
+            End If
+            ctrl.Visible = False
+            ctrl.Dock = DockStyle.Fill
+            m_HostPanel.Controls.Add(ctrl)
+        End If
+        AddHandler page.TitleChanged, AddressOf TitleChanged
+        If index <= m_nIndexSelected Then m_nIndexSelected += 1
+        SelectedIndex = index
+    End Sub
+
+    ''' <summary>
+    ''' Called by the collection once the page at index has left it. Removing the selected page
+    ''' selects the one that takes its place (or the new last one).
+    ''' </summary>
+    Friend Sub DetachPage(ByVal page As TabPanelPage, ByVal index As Integer)
+        RemoveHandler page.TitleChanged, AddressOf TitleChanged
+        Dim ctrl As Control = TryCast(page.PageForm, Control)
+        If ctrl IsNot Nothing Then m_HostPanel.Controls.Remove(ctrl)
+        page.TabPanel = Nothing
+        page.Selected = False
+        If index < m_nIndexSelected Then
+            m_nIndexSelected -= 1
+            m_TabBar.CaculateTabSize()
+        ElseIf index = m_nIndexSelected Then
+            m_nIndexSelected = -2
+            SelectedIndex = Math.Min(index, m_Pages.Count - 1)
+        Else
+            m_TabBar.CaculateTabSize()
+        End If
     End Sub
 
 #End Region

@@ -23,6 +23,15 @@ Public Class TabPanelPage
 
     Private m_strTitle As String = ""
     Public Property Text() As String
+        Get
+            Return m_strTitle
+        End Get
+        Set(ByVal Value As String)
+            If Value = m_strTitle Then Exit Property
+            m_strTitle = Value
+            RaiseEvent TitleChanged(Me, EventArgs.Empty)
+        End Set
+    End Property
 
     Private m_objCtrl As Object = Nothing
     Public ReadOnly Property PageForm() As Object
@@ -31,12 +40,15 @@ Public Class TabPanelPage
         End Get
     End Property
 
+    ''' <summary>
+    ''' Whether the hosted control shows: only the selected page's does.
+    ''' </summary>
     Public Property Visible() As Boolean
         Get
-
+            Return TypeOf m_objCtrl Is Control AndAlso CType(m_objCtrl, Control).Visible
         End Get
         Set(ByVal Value As Boolean)
-
+            If TypeOf m_objCtrl Is Control Then CType(m_objCtrl, Control).Visible = Value
         End Set
     End Property
 

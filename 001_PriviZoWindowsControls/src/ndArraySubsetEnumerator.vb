@@ -17,4 +17,20 @@ Partial Friend Class ndArraySubsetEnumerator
     Public Sub Reset() Implements System.Collections.IEnumerator.Reset
         m_current = -1
     End Sub
+    ''' <summary>
+    ''' Stays past the end once the count is reached.
+    ''' </summary>
+    Public Function MoveNext() As Boolean Implements System.Collections.IEnumerator.MoveNext
+        If m_current < m_total Then m_current += 1
+        Return m_current < m_total
+    End Function
+    ''' <summary>
+    ''' Throws before the first MoveNext and after the last, as enumerators do.
+    ''' </summary>
+    Public ReadOnly Property Current() As Object Implements System.Collections.IEnumerator.Current
+        Get
+            If m_current < 0 OrElse m_current >= m_total Then Throw New InvalidOperationException()
+            Return m_array(m_current)
+        End Get
+    End Property
 End Class

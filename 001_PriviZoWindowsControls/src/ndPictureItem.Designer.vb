@@ -23,4 +23,33 @@ Partial Class ndPictureItem
     'Do not modify it using the code editor.
     Private WithEvents chkImage As System.Windows.Forms.CheckBox
     Private WithEvents picImage As System.Windows.Forms.PictureBox
+
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Me.chkImage = New System.Windows.Forms.CheckBox
+        Me.picImage = New System.Windows.Forms.PictureBox
+        Me.SuspendLayout()
+        '
+        'chkImage
+        '
+        Me.chkImage.Location = New System.Drawing.Point(6, 6)
+        Me.chkImage.Name = "chkImage"
+        Me.chkImage.Size = New System.Drawing.Size(15, 14)
+        Me.chkImage.BackColor = System.Drawing.Color.Transparent
+        '
+        'picImage
+        '
+        Me.picImage.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.picImage.Name = "picImage"
+        Me.picImage.SizeMode = System.Windows.Forms.PictureBoxSizeMode.Zoom
+        '
+        'ndPictureItem
+        '
+        Me.Controls.Add(Me.chkImage)
+        Me.Controls.Add(Me.picImage)
+        Me.Name = "ndPictureItem"
+        Me.Padding = New System.Windows.Forms.Padding(4)
+        Me.Size = New System.Drawing.Size(100, 100)
+        Me.ResumeLayout(False)
+    End Sub
 End Class

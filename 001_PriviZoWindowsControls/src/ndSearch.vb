@@ -66,17 +66,40 @@ Public Class ndSearch
 
 
     Private m_SearchMore As Boolean
+    ''' <summary>
+    ''' Shows the search-type icon with the more mark (SearchIcon2).
+    ''' </summary>
     Public Property SearchMore() As Boolean
         Get
             Return m_SearchMore
         End Get
         Set(ByVal value As Boolean)
             m_SearchMore = value
+            IconButton.Image = If(value, My.Resources.SearchIcon2, My.Resources.SearchIcon1)
         End Set
     End Property
 
 
+    ''' <summary>
+    ''' What the user typed; "" while the tip shows.
+    ''' </summary>
     Public Property SearchText() As String
+        Get
+            Return If(m_blnOnChangeTipText, txtSearch.Text, "")
+        End Get
+        Set(ByVal value As String)
+            If value = "" Then
+                m_blnOnChangeTipText = False
+                txtSearch.Text = ""
+                btn_clear.Visible = False
+                ShowTip()
+            Else
+                m_blnOnChangeTipText = True
+                txtSearch.ForeColor = Color.Black
+                txtSearch.Text = value
+            End If
+        End Set
+    End Property
 
     Public Property SearchTipText() As String
         Get
@@ -103,8 +126,77 @@ Public Class ndSearch
         End Set
     End Property
 
+    ''' <summary>
+    ''' With Timer, TextChangedByTimer comes once typing has paused for TimerInterval; without,
+    ''' at every change.
+    ''' </summary>
     Public Property Timer() As Boolean
 
     Private m_imgBackImage As Image
+
+    Public Sub New()
+        InitializeComponent()
+    End Sub
+
+    ''' <summary>
+    ''' Writes the tip in grey into the box while it is empty and has no focus.
+    ''' </summary>
+    Private Sub ShowTip()
+        If txtSearch.Text <> "" OrElse txtSearch.Focused Then Exit Sub
+        txtSearch.ForeColor = Color.Gray
+        txtSearch.Text = m_SearchTipText
+    End Sub
+
+    Private Sub txtSearch_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtSearch.GotFocus
+        If m_blnOnChangeTipText Then Exit Sub
+        txtSearch.Text = ""
+        txtSearch.ForeColor = Color.Black
+        m_blnOnChangeTipText = True
+    End Sub
+
+    Private Sub txtSearch_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtSearch.LostFocus
+        If txtSearch.Text <> "" Then Exit Sub
+        m_blnOnChangeTipText = False
+        ShowTip()
+    End Sub
+
+    Private Sub txtSearch_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtSearch.TextChanged
+        If Not m_blnOnChangeTipText Then Exit Sub
+        btn_clear.Visible = txtSearch.Text <> ""
+        RaiseEvent TextChanged(Me, e)
+        If Me.Timer Then
+            m_dblLastKeyTime = Environment.TickCount
+            Timer1.Start()
+        Else
+            RaiseEvent TextChangedByTimer(Me, e)
+        End If
+    End Sub
+
+    Private Sub Timer1_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles Timer1.Tick
+        If Environment.TickCount - m_dblLastKeyTime < m_TimerInterval Then Exit Sub
+        Timer1.Stop()
+        RaiseEvent TextChangedByTimer(Me, EventArgs.Empty)
+    End Sub
+
+    Private Sub btn_clear_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btn_clear.Click
+        txtSearch.Text = ""
+        txtSearch.Focus()
+    End Sub
+
+    Private Sub IconButton_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles IconButton.Click
+        RaiseEvent SearchTypeClick(Me, e)
+    End Sub
+
+    Private Sub txtSearch_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtSearch.KeyDown
+        RaiseEvent KeyDown(Me, e)
+    End Sub
+
+    Private Sub txtSearch_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtSearch.KeyPress
+        RaiseEvent KeyPress(Me, New KeyEventArgs(CType(AscW(e.KeyChar), Keys)))
+    End Sub
+
+    Private Sub txtSearch_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtSearch.KeyUp
+        RaiseEvent KeyUp(Me, e)
+    End Sub
 
 End Class

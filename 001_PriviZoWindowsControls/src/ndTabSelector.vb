@@ -115,7 +115,52 @@ Public Class ndTabSelector
     ''' Only ever checks; a click on a checked selector changes nothing, so unchecking is left to
     ''' code setting Checked.
     ''' </summary>
-    Private Sub ndTabSelector_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ndTabSelector_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Click
         Me.Checked = True
+    End Sub
+
+    ''' <summary>
+    ''' The down image while pressed, the hover image while the mouse is over it, else the
+    ''' background (checked or normal skin); stretched by the reserved margins, the title on top.
+    ''' </summary>
+    Protected Overrides Sub OnPaint(ByVal e As System.Windows.Forms.PaintEventArgs)
+        Dim img As Image = Me.BackgroundImage
+        If isMouseDown AndAlso m_skinMouseDownImage IsNot Nothing Then
+            img = m_skinMouseDownImage
+        ElseIf isMouseInControl AndAlso m_skinMouseHoverImage IsNot Nothing Then
+            img = m_skinMouseHoverImage
+        End If
+        Dim m As Padding = skinImageReserveRect
+        Global.PriviZo.Windows.Drawing.DrawSplitImage(e.Graphics, img, Me.ClientRectangle, String.Format("{0},{1},{2},{3}", m.Left, m.Top, m.Right, m.Bottom))
+        Dim c As Color = If(isChecked, m_onCheckTitleColor, m_onUnCheckTitleColor)
+        If c.IsEmpty Then c = Me.ForeColor
+        Using b As New SolidBrush(c), sf As StringFormat = Global.PriviZo.Windows.Drawing.AlignFormat(m_titleTextAlign)
+            e.Graphics.DrawString(m_titleText, Me.Font, b, Me.ClientRectangle, sf)
+        End Using
+        MyBase.OnPaint(e)
+    End Sub
+
+    Protected Overrides Sub OnMouseEnter(ByVal e As System.EventArgs)
+        isMouseInControl = True
+        Me.Invalidate()
+        MyBase.OnMouseEnter(e)
+    End Sub
+
+    Protected Overrides Sub OnMouseLeave(ByVal e As System.EventArgs)
+        isMouseInControl = False
+        Me.Invalidate()
+        MyBase.OnMouseLeave(e)
+    End Sub
+
+    Protected Overrides Sub OnMouseDown(ByVal e As System.Windows.Forms.MouseEventArgs)
+        isMouseDown = True
+        Me.Invalidate()
+        MyBase.OnMouseDown(e)
+    End Sub
+
+    Protected Overrides Sub OnMouseUp(ByVal e As System.Windows.Forms.MouseEventArgs)
+        isMouseDown = False
+        Me.Invalidate()
+        MyBase.OnMouseUp(e)
     End Sub
 End Class

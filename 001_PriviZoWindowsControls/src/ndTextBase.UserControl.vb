@@ -23,7 +23,7 @@ Public Class ndTextBase : Inherits System.Windows.Forms.UserControl
         FixedLine
     End Enum
 #Region " 私用变数宣告 "
-    Private m_Graphics As Drawing.Graphics
+    Private m_Graphics As System.Drawing.Graphics
 
     Private m_SideWidth As Integer = 4      '间隔宽度
     Private m_ndBRColor1 As Color = Color.RoyalBlue     '边框(外)颜色
@@ -95,6 +95,7 @@ Public Class ndTextBase : Inherits System.Windows.Forms.UserControl
         End Get
         Set(ByVal Value As Boolean)
             m_ndButton1 = Value
+            ndTextBase_Resize(Me, EventArgs.Empty)
         End Set
     End Property
     <DefaultValue(False)> <Category("PriviZo 属性"), Description("是否使用自订按钮二，预设为F10单选按钮。")> _
@@ -104,6 +105,7 @@ Public Class ndTextBase : Inherits System.Windows.Forms.UserControl
         End Get
         Set(ByVal Value As Boolean)
             m_ndButton2 = Value
+            ndTextBase_Resize(Me, EventArgs.Empty)
         End Set
     End Property
     <DefaultValue(False)> <Category("PriviZo 属性"), Description("是否使用自订按钮三，预设为F10多选按钮。")> _
@@ -113,6 +115,7 @@ Public Class ndTextBase : Inherits System.Windows.Forms.UserControl
         End Get
         Set(ByVal Value As Boolean)
             m_ndButton3 = Value
+            ndTextBase_Resize(Me, EventArgs.Empty)
         End Set
     End Property
 
@@ -130,6 +133,7 @@ Public Class ndTextBase : Inherits System.Windows.Forms.UserControl
         End Get
         Set(ByVal Value As Boolean)
             m_ndButtonMore = Value
+            ndTextBase_Resize(Me, EventArgs.Empty)
         End Set
     End Property
 
@@ -164,6 +168,7 @@ Public Class ndTextBase : Inherits System.Windows.Forms.UserControl
             ' through this property.
             If Value Is Nothing Then Exit Property
             Me.m_ndButtonImg1 = Value.Clone
+            ndTextBase_Resize(Me, EventArgs.Empty)
         End Set
     End Property
 
@@ -175,6 +180,7 @@ Public Class ndTextBase : Inherits System.Windows.Forms.UserControl
         Set(ByVal Value As Image)
             If Value Is Nothing Then Exit Property
             Me.m_ndButtonImg2 = Value.Clone
+            ndTextBase_Resize(Me, EventArgs.Empty)
         End Set
     End Property
 
@@ -186,6 +192,7 @@ Public Class ndTextBase : Inherits System.Windows.Forms.UserControl
         Set(ByVal Value As Image)
             If Value Is Nothing Then Exit Property
             Me.m_ndButtonImg3 = Value.Clone
+            ndTextBase_Resize(Me, EventArgs.Empty)
         End Set
     End Property
 
@@ -425,6 +432,144 @@ Property WordWrap() As Boolean
 
     Public Sub SelectAll()
         Me.m_TextBox.SelectAll()
+    End Sub
+
+#End Region
+
+#Region " 事件处理 "
+
+    ''' <summary>
+    ''' The control hands its focus on to the text box.
+    ''' </summary>
+    Private Sub ndTextBase_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs)
+        Me.m_TextBox.Focus()
+    End Sub
+
+    Private Sub m_TextBox_Validated(ByVal sender As Object, ByVal e As System.EventArgs)
+        RaiseEvent Validated(Me, e)
+    End Sub
+
+    Private Sub m_TextBox_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs)
+        RaiseEvent Validating(Me, e)
+    End Sub
+
+    Private Sub ndTextBase_VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+        RaiseEvent VisibleChanged(Me, e)
+    End Sub
+
+    ''' <summary>
+    ''' The buttons asked for stand at the right (the more button first, then one, two, three), each
+    ''' as wide as it is high with m_SideWidth between; the text box takes the rest. The more button
+    ''' shows only while the text is wider than the box.
+    ''' </summary>
+    Private Sub ndTextBase_Resize(ByVal sender As Object, ByVal e As System.EventArgs)
+        If Me.m_TextBox Is Nothing Then Exit Sub
+        Dim h As Integer = Me.ClientSize.Height - 4
+        Dim x As Integer = Me.ClientSize.Width - 2
+        Dim buttons() As Button = {m_Button3, m_Button2, m_Button1}
+        Dim shown() As Boolean = {m_ndButton3, m_ndButton2, m_ndButton1}
+        Dim images() As Image = {m_ndButtonImg3, m_ndButtonImg2, m_ndButtonImg1}
+        For i As Integer = 0 To 2
+            buttons(i).Visible = shown(i)
+            If Not shown(i) Then Continue For
+            buttons(i).Image = images(i)
+            buttons(i).SetBounds(x - h, 2, h, h)
+            x -= h + m_SideWidth
+        Next
+        Dim more As Boolean = m_ndButtonMore AndAlso TextRenderer.MeasureText(Me.m_TextBox.Text, Me.m_TextBox.Font).Width > x - 3
+        m_ButtonMore.Visible = more
+        If more Then
+            m_ButtonMore.SetBounds(x - h, 2, h, h)
+            x -= h + m_SideWidth
+        End If
+        If Me.m_TextBox.Multiline Then
+            Me.m_TextBox.SetBounds(3, 2, x - 3, Me.ClientSize.Height - 4)
+        Else
+            Me.m_TextBox.SetBounds(3, (Me.ClientSize.Height - Me.m_TextBox.Height) \ 2, x - 3, Me.m_TextBox.Height)
+        End If
+    End Sub
+
+    Private Sub m_Button_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles m_Button1.Click, m_Button2.Click, m_Button3.Click
+        Dim which As ndButtonDateFunEnum = If(sender Is m_Button1, ndButtonDateFunEnum.Button1, If(sender Is m_Button2, ndButtonDateFunEnum.Button2, ndButtonDateFunEnum.Button3))
+        m_ndClickButton = which.ToString().ToLower()
+        If which = m_ndButtonDateFun Then ShowDateWindow()
+        RaiseEvent ndButtonClick(m_ndClickButton)
+    End Sub
+
+    ''' <summary>
+    ''' The calendar opens under the box on the text's date; the day picked becomes the text.
+    ''' </summary>
+    Private Sub ShowDateWindow()
+        Dim calendar As New MonthCalendar
+        calendar.MaxSelectionCount = 1
+        Dim day As Date
+        If Date.TryParse(Me.Text, day) Then calendar.SetDate(day)
+        Dim drop As New ToolStripDropDown
+        drop.Padding = Padding.Empty
+        drop.Items.Add(New ToolStripControlHost(calendar))
+        AddHandler calendar.DateSelected, Sub(s As Object, args As DateRangeEventArgs)
+                                              Me.Text = args.Start.ToString("yyyy/MM/dd")
+                                              drop.Close()
+                                          End Sub
+        drop.Show(Me, 0, Me.Height)
+    End Sub
+
+    Private Sub m_ButtonMore_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles m_ButtonMore.Click
+        RaiseEvent ndButtonMoreClick(Me, e)
+    End Sub
+
+    Private Sub m_TextBox_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles m_TextBox.GotFocus
+        RaiseEvent GotFocus(Me, e)
+    End Sub
+
+    Private Sub m_TextBox_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles m_TextBox.LostFocus
+        RaiseEvent LostFocus(Me, e)
+    End Sub
+
+    Private Sub m_TextBox_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles m_TextBox.KeyDown
+        RaiseEvent KeyDown(Me, e)
+    End Sub
+
+    Private Sub m_TextBox_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles m_TextBox.KeyPress
+        RaiseEvent KeyPress(Me, e)
+    End Sub
+
+    Private Sub m_TextBox_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles m_TextBox.KeyUp
+        RaiseEvent KeyUp(Me, e)
+    End Sub
+
+    Private Sub m_TextBox_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles m_TextBox.MouseDown
+        RaiseEvent MouseDown(Me, e)
+    End Sub
+
+    Private Sub m_TextBox_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles m_TextBox.DoubleClick
+        RaiseEvent DoubleClick(Me, e)
+    End Sub
+
+    Private Sub m_TextBox_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles m_TextBox.TextChanged
+        If m_ndButtonMore Then ndTextBase_Resize(Me, e)
+        RaiseEvent TextChanged(Me, e)
+    End Sub
+
+    ''' <summary>
+    ''' The frame of BorderStyle: one line in ndBRColor1, Fixed3D adds an inner one in ndBRColor2,
+    ''' FixedLine is an underline.
+    ''' </summary>
+    Protected Overrides Sub OnPaint(ByVal e As System.Windows.Forms.PaintEventArgs)
+        MyBase.OnPaint(e)
+        Dim r As New Rectangle(0, 0, Me.Width - 1, Me.Height - 1)
+        Using outer As New Pen(m_ndBRColor1), inner As New Pen(m_ndBRColor2)
+            Select Case m_ndBorderStyle
+                Case ndBorderStyle.FixedSingle
+                    e.Graphics.DrawRectangle(outer, r)
+                Case ndBorderStyle.Fixed3D
+                    e.Graphics.DrawRectangle(outer, r)
+                    r.Inflate(-1, -1)
+                    e.Graphics.DrawRectangle(inner, r)
+                Case ndBorderStyle.FixedLine
+                    e.Graphics.DrawLine(outer, 0, r.Bottom, r.Right, r.Bottom)
+            End Select
+        End Using
     End Sub
 
 #End Region

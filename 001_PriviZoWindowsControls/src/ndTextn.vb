@@ -333,14 +333,16 @@ Partial Public Class ndTextn : Inherits PriviZo.Windows.Controls.ndTextBase
                     val = getString(m_TextBind, Me.m_CommaFg)
                 End If
             End If
+            ' The caret keeps its distance from the end, so thousands marks put in before it do
+            ' not move it off the digit just typed.
+            Dim fromEnd As Integer = MyBase.Text.Length - MyBase.SelectionStart
             MyBase.Text = val
 
-            ' A caret at or past the end moves to the last position, e.g. length 5 gives 4.
-            ' Otherwise the position saved before the edit is restored.
+            ' A caret at or past the end stays at the end, e.g. length 5 gives 5.
             If MyBase.SelectionStart >= val.Length Then
-                MyBase.SelectionStart = val.Length - 1
+                MyBase.SelectionStart = val.Length
             Else
-                MyBase.SelectionStart = m_OriginalStart
+                MyBase.SelectionStart = Math.Max(0, val.Length - fromEnd)
             End If
 
             Exit Do

@@ -25,6 +25,7 @@ namespace PriviZoHost
                 case "record": RecordExample.Run(args); break;
                 case "upload": UploadExample.Run(args); break;
                 case "controls": ControlsExample.Run(args); break;
+                case "morecontrols": MoreControlsExample.Run(args); break;
                 case "sync": SyncExample.Run(args); break;
                 default:
                     Console.Error.WriteLine("usage: PriviZoHost rss|record|controls|schedule|upload|sync [arguments]");
