@@ -18,6 +18,7 @@ namespace PriviZoHost
         [STAThread]
         static int Main(string[] args)
         {
+            Application.EnableVisualStyles();
             switch (args.Length > 0 ? args[0].ToLower() : "")
             {
                 case "schedule": ScheduleExample.Run(args); break;
@@ -28,7 +29,7 @@ namespace PriviZoHost
                 case "morecontrols": MoreControlsExample.Run(args); break;
                 case "sync": SyncExample.Run(args); break;
                 default:
-                    Console.Error.WriteLine("usage: PriviZoHost rss|record|controls|schedule|upload|sync [arguments]");
+                    Console.Error.WriteLine("usage: PriviZoHost rss|record|controls|morecontrols|schedule|upload|sync [arguments]");
                     return 1;
             }
             return 0;
