@@ -8,7 +8,7 @@ export MONO_IOMAP=all
 runner=$(ls ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe)
 passed=0; failed=0; status=0
 for dll in tests/*/bin/Release/net48/PriviZo.*Tests.dll; do
-  out=$(xvfb-run -a mono "$runner" "$dll" -noshadow -parallel none 2>&1) || status=1
+  out=$(timeout 1500 xvfb-run -a -s "-screen 0 1280x900x24" mono "$runner" "$dll" -noshadow -parallel none 2>&1) || status=1
   echo "$out"
   line=$(echo "$out" | grep -E "Total: [0-9]+" | tail -1)
   [ -n "$line" ] || { status=1; continue; }
