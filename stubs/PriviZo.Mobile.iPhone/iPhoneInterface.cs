@@ -19,7 +19,6 @@ namespace PriviZo.Mobile.iPhone
         };
 
         private readonly CommonPath commonPath = new CommonPath();
-        private ConnectEventHandler connectEvent;
 
         public iPhoneInterface()
         {
@@ -34,14 +33,13 @@ namespace PriviZo.Mobile.iPhone
         {
             add
             {
-                connectEvent += value;
                 ThreadPool.QueueUserWorkItem(delegate
                 {
                     Thread.Sleep(300);
                     value(this, new NotificationMessage(IsConnected ? ConnectNotificationMessage.Connected : ConnectNotificationMessage.Disconnected));
                 });
             }
-            remove { connectEvent -= value; }
+            remove { }
         }
 
         public bool IsConnected { get { return Directory.Exists(Root); } }
