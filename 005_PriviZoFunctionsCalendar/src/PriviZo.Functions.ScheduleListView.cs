@@ -529,10 +529,6 @@ namespace PriviZo.Functions.Calendar
         [Category("ScheduleListItem")]
         public string Name
         {
-            get
-            {
-                return m_name;
-            }
             set
             {
                 m_name = value;
@@ -553,10 +549,6 @@ namespace PriviZo.Functions.Calendar
         [Category("ScheduleListItem")]
         public bool AllDay
         {
-            get
-            {
-                return m_allDay;
-            }
             set
             {
                 m_allDay = value;
@@ -661,10 +653,6 @@ namespace PriviZo.Functions.Calendar
         [Browsable(false)]
         public object Tag
         {
-            get
-            {
-                return m_tag;
-            }
             set
             {
                 m_tag = value;
