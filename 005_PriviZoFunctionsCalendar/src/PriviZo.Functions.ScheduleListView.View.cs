@@ -13,8 +13,6 @@ namespace PriviZo.Functions.Calendar
         /// </summary>
         const int dayHeight = 48 * halfHourHeight;
 
-        DateTime mouseDownTime = DateTime.MinValue;
-
         public void AddItem(ndScheduleListItem item)
         {
             this.m_itemList.Add(item);
@@ -290,7 +288,6 @@ namespace PriviZo.Functions.Calendar
             this.isMouseDown = true;
             this.MouseDown_X = e.X;
             this.MouseDown_Y = e.Y;
-            this.mouseDownTime = PointToTime(e.X, e.Y);
 
             Rectangle r;
             ndScheduleListItem item = HitItem(e.Location, out r);
@@ -312,8 +309,8 @@ namespace PriviZo.Functions.Calendar
             else
             {
                 this.selectedItem = null;
-                this.selectionStart = this.mouseDownTime;
-                this.selectionEnd = this.mouseDownTime.AddMinutes(30);
+                this.selectionStart = PointToTime(e.X, e.Y);
+                this.selectionEnd = this.selectionStart.AddMinutes(30);
                 this.isMoveSelectArea = true;
                 Invalidate();
             }
@@ -331,15 +328,16 @@ namespace PriviZo.Functions.Calendar
             }
 
             DateTime t = PointToTime(e.X, e.Y);
+            DateTime down = PointToTime(this.MouseDown_X, this.MouseDown_Y);
             if (this.isMoveSelectArea)
             {
-                this.selectionStart = t < this.mouseDownTime ? t : this.mouseDownTime;
-                this.selectionEnd = (t < this.mouseDownTime ? this.mouseDownTime : t).AddMinutes(30);
+                this.selectionStart = t < down ? t : down;
+                this.selectionEnd = (t < down ? down : t).AddMinutes(30);
                 Invalidate();
             }
             else if (this.selectedItem != null && this.m_Action != SelectionItemAction.Default)
             {
-                TimeSpan delta = t - this.mouseDownTime;
+                TimeSpan delta = t - down;
                 TimeSpan halfHour = TimeSpan.FromMinutes(30);
                 DateTime start = this.selectedItem_src_start, end = this.selectedItem_src_end;
                 if (this.m_Action == SelectionItemAction.Move)
