@@ -90,7 +90,6 @@ namespace PriviZo.Functions.Calendar
             foreach (ndScheduleListItem item in this.m_itemList)
             {
                 item.DateRectDic.Clear();
-                item.DateConflictDic.Clear();
             }
 
             for (int d = 0; d < this.displayDays; d++)
@@ -137,7 +136,6 @@ namespace PriviZo.Functions.Calendar
                 r.X += item.SortIndex * w;
                 r.Width = w;
                 item.DateRectDic[day] = r;
-                item.DateConflictDic[day] = lanes;
             }
         }
 

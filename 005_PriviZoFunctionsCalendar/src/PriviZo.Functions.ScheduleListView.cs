@@ -713,7 +713,6 @@ namespace PriviZo.Functions.Calendar
         public void Dispose()
         {
             DateRectDic.Clear();
-            DateConflictDic.Clear();
             m_font.Dispose();
         }
     }
