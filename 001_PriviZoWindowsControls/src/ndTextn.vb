@@ -18,12 +18,6 @@ Partial Public Class ndTextn : Inherits PriviZo.Windows.Controls.ndTextBase
     Private m_ReadOnly As ReadOnlyType = ReadOnlyType.Normal
     Private m_AutoTab As AutoTabType = AutoTabType.EnterUpDown
 
-    ''' <summary>
-    ''' Caret position captured in KeyDown and MouseDown before the text changes. TextChanged
-    ''' restores it after rewriting the text.
-    ''' </summary>
-    Private m_OriginalStart As Integer = 0
-
     Private m_ShowZero As Boolean = True            '是否要显示0
     Private m_Minus As Boolean = True               '是否可以输入负数
 
@@ -365,8 +359,6 @@ Partial Public Class ndTextn : Inherits PriviZo.Windows.Controls.ndTextBase
 
     Private Sub nText_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
         Do
-            ' Saved before the key changes the text, for TextChanged to restore.
-            m_OriginalStart = MyBase.SelectionStart
             '------------------------------------------------------------------------------
             '       定义输入的键
             If FunctionKeyCode(e.KeyCode) Then Exit Do
@@ -428,9 +420,7 @@ Partial Public Class ndTextn : Inherits PriviZo.Windows.Controls.ndTextBase
     End Sub
 
     Private Sub nText_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles MyBase.MouseDown
-        '开始输入当时位置
         Do
-            m_OriginalStart = MyBase.SelectionStart
 
             '小数点跳位处理
             Do
