@@ -71,10 +71,6 @@ Namespace Global.PriviZo
             Return list
         End Function
 
-        Public Overrides Function ToString() As String
-            Return m_Name
-        End Function
-
     End Class
 
     ''' <summary>
@@ -115,10 +111,7 @@ Namespace Global.PriviZo
     ''' </summary>
     Public Class TVDragWrapper
 
-        Private m_Tree As TreeView
-
         Public Sub New(ByVal tree As TreeView)
-            m_Tree = tree
         End Sub
 
     End Class
