@@ -44,9 +44,9 @@ namespace PriviZoHost
             Application.Run(form);
         }
 
-        static Bitmap Plain(Color color)
+        internal static Bitmap Plain(Color color)
         {
-            Bitmap bmp = new Bitmap(8, 8);
+            Bitmap bmp = new Bitmap(16, 16);
             using (Graphics g = Graphics.FromImage(bmp))
                 g.Clear(color);
             return bmp;

@@ -23,7 +23,7 @@ namespace PriviZoHost
             Panel typing = new Panel();
             ndSearch search = new ndSearch { Location = new Point(10, 10), Size = new Size(220, 24), SearchTipText = "Search", Timer = true, TimerInterval = 500 };
             search.TextChangedByTimer += (s, e) => Console.WriteLine("TextChangedByTimer {0}", search.SearchText);
-            ndTextn amount = new ndTextn { Location = new Point(10, 50), Size = new Size(140, 22), ndDecimalCount = 2, ndCommaFg = true, ndButton1 = true, ndButtonImg1 = Plain(Color.SteelBlue) };
+            ndTextn amount = new ndTextn { Location = new Point(10, 50), Size = new Size(140, 22), ndDecimalCount = 2, ndCommaFg = true, ndButton1 = true, ndButtonImg1 = ControlsExample.Plain(Color.SteelBlue) };
             ndTextn count = new ndTextn { Location = new Point(10, 84), Size = new Size(140, 22), ndMinus = false };
             amount.LostFocus += (s, e) => Console.WriteLine("amount {0} = {1}", amount.Text, amount.ndTextBind);
             count.LostFocus += (s, e) => Console.WriteLine("count {0} = {1}", count.Text, count.ndTextBind);
@@ -33,11 +33,11 @@ namespace PriviZoHost
             Panel pictures = new Panel();
             for (int i = 0; i < 2; i++)
             {
-                ndPictureItem item = new ndPictureItem { Location = new Point(10 + i * 110, 10), PictureImage = Plain(i == 0 ? Color.Tomato : Color.SeaGreen), BorderLine = true };
+                ndPictureItem item = new ndPictureItem { Location = new Point(10 + i * 110, 10), PictureImage = ControlsExample.Plain(i == 0 ? Color.Tomato : Color.SeaGreen), BorderLine = true };
                 item.CheckedChanged += (s, e) => Console.WriteLine("ndPictureItem.CheckedChanged {0}", ((ndPictureItem)s).Checked);
                 pictures.Controls.Add(item);
                 ndTabSelector tab = new ndTabSelector { Location = new Point(10 + i * 110, 130), Size = new Size(100, 26), TitleText = "Tab " + (i + 1), TitleTextAlign = ContentAlignment.MiddleCenter,
-                    SkinNormalImage = Plain(Color.LightGray), SkinCheckedImage = Plain(Color.SteelBlue), SkinMouseHoverImage = Plain(Color.LightSteelBlue), OnCheckTitleColor = Color.White, OnUnCheckTitleColor = Color.Black };
+                    SkinNormalImage = ControlsExample.Plain(Color.LightGray), SkinCheckedImage = ControlsExample.Plain(Color.SteelBlue), SkinMouseHoverImage = ControlsExample.Plain(Color.LightSteelBlue), OnCheckTitleColor = Color.White, OnUnCheckTitleColor = Color.Black };
                 tab.Checked = i == 0;
                 tab.CheckedChanged += (s, e) => { ndTabSelector me = (ndTabSelector)s; Console.WriteLine("ndTabSelector.CheckedChanged {0}", me.Checked); if (me.Checked) foreach (Control c in pictures.Controls) if (c is ndTabSelector && c != me) ((ndTabSelector)c).Checked = false; };
                 pictures.Controls.Add(tab);
@@ -59,14 +59,6 @@ namespace PriviZoHost
             form.Controls.Add(tabs);
             form.Controls.Add(add);
             Application.Run(form);
-        }
-
-        static Bitmap Plain(Color color)
-        {
-            Bitmap bmp = new Bitmap(16, 16);
-            using (Graphics g = Graphics.FromImage(bmp))
-                g.Clear(color);
-            return bmp;
         }
     }
 }
