@@ -149,6 +149,23 @@ Namespace Controls10
     Public Class SmallControlTests
 
         <Fact>
+        Public Sub ArraySubsetEnumeratorWalksOnlyTheCountAndThrowsOutside()
+            Dim type As Type = GetType(TabPanel).Assembly.GetType("PriviZo.Windows.Controls.ndArraySubsetEnumerator")
+            Dim en As IEnumerator = CType(Activator.CreateInstance(type, New Object() {New Object() {"a", "b", "c"}, 2}), IEnumerator)
+            Assert.Throws(Of InvalidOperationException)(Function() en.Current)
+            Assert.True(en.MoveNext())
+            Assert.Equal("a", en.Current)
+            Assert.True(en.MoveNext())
+            Assert.Equal("b", en.Current)
+            Assert.False(en.MoveNext())
+            Assert.False(en.MoveNext())
+            Assert.Throws(Of InvalidOperationException)(Function() en.Current)
+            en.Reset()
+            Assert.True(en.MoveNext())
+            Assert.Equal("a", en.Current)
+        End Sub
+
+        <Fact>
         Public Sub SelectorAndPictureTileCheckOnClick()
             Dim selector As New ndTabSelector()
             Dim raised As Integer = 0
