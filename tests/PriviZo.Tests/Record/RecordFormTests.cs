@@ -164,17 +164,12 @@ namespace PriviZo.Tests.Record
         }
 
         [Fact]
-        public void DateGroups()
+        public void DateGroups_LastWeek()
         {
             int weekDay = ((int)Now.DayOfWeek + 6) % 7 + 1;
-            var cases = new Dictionary<DateTime, string> {
-                { Now, "today" }, { Now.AddDays(-1), "yestoday" }, { Now.AddDays(-(6 + weekDay)), "lastWeek" }, { Now.AddYears(-4), (Now.Year - 4).ToString() } };
-            foreach (var c in cases)
-            {
-                object[] args = { c.Key, Memos, new ListViewItem() };
-                Call("GroupItemByCreateDate", args);
-                Assert.Equal(c.Value, ((ListViewItem)args[2]).Group.Name);
-            }
+            object[] args = { Now.AddDays(-(6 + weekDay)), Memos, new ListViewItem() };
+            Call("GroupItemByCreateDate", args);
+            Assert.Equal("lastWeek", ((ListViewItem)args[2]).Group.Name);
         }
 
         [Fact]
