@@ -6,7 +6,7 @@ Namespace Global.PriviZo.Windows.Drawing
     ''' <summary>
     ''' 控件共用的绘图方法：按 ndSplit（左,上,右,下）九宫格拉伸背景图片。
     ''' </summary>
-    Friend Module ndDrawing
+    Public Module ndDrawing
 
         ''' <summary>
         ''' 把 "l,t,r,b" 解析为四个边距；格式不对时返回 0,0,0,0（整图拉伸）。
