@@ -11,7 +11,7 @@ namespace PriviZo.SDK.Utility
 {
     public static class Common2
     {
-        public enum enmCallType { MethodInvoke, PropertyGet, PropertySet }
+        public enum enmCallType { MethodInvoke }
 
         public static string FormatFileSize(long size)
         {
@@ -114,13 +114,11 @@ namespace PriviZo.SDK.Utility
             }
         }
 
-        /// <summary>Calls a method or gets/sets a property by name; null when obj is null.</summary>
+        /// <summary>Calls the method by name; null when obj is null.</summary>
         public static object ndCallByName(object obj, string memberName, enmCallType callType, object[] args)
         {
             if (obj == null) return null;
-            BindingFlags flags = BindingFlags.Public | BindingFlags.NonPublic | BindingFlags.Instance
-                | (callType == enmCallType.MethodInvoke ? BindingFlags.InvokeMethod : callType == enmCallType.PropertyGet ? BindingFlags.GetProperty : BindingFlags.SetProperty);
-            return obj.GetType().InvokeMember(memberName, flags, null, obj, args);
+            return obj.GetType().InvokeMember(memberName, BindingFlags.Public | BindingFlags.NonPublic | BindingFlags.Instance | BindingFlags.InvokeMethod, null, obj, args);
         }
     }
 }
