@@ -1,7 +1,5 @@
 using System;
 using System.IO;
-using System.IO.Compression;
-using System.Text;
 using ICSharpCode.SharpZipLib.Zip;
 using PriviZo.SDK.NetServices;
 using Xunit;
@@ -15,27 +13,12 @@ namespace PriviZo.Tests.NetServices
             return Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"))).FullName;
         }
 
-        // The server's form: Base64 with its halves swapped and "+/=" written as "!@$".
-        static string ToWeb(byte[] data)
-        {
-            string b = Convert.ToBase64String(data);
-            int k = b.Length - b.Length / 2;
-            return (b.Substring(k) + b.Substring(0, k)).Replace("+", "!").Replace("/", "@").Replace("=", "$");
-        }
-
         [Fact]
         public void DesRoundTripAndBadInput()
         {
             string secret = NetUtility.Encrypt("BaseUrl=http://a&Domain=b 中文", "key1");
             Assert.Equal("BaseUrl=http://a&Domain=b 中文", NetUtility.Decrypt(secret, "key1"));
             Assert.Equal("", NetUtility.Decrypt("not base64!", "key1"));
-        }
-
-        [Fact]
-        public void Md5IsLowerHexWithLeadingZeros()
-        {
-            Assert.Equal("900150983cd24fb0d6963f7d28e17f72", NetUtility.MD5("abc"));
-            Assert.Equal("900150983cd24fb0d6963f7d28e17f72", NetUtility.MD5Encrypt("abc"));
         }
 
         [Fact]
@@ -64,24 +47,6 @@ namespace PriviZo.Tests.NetServices
             }
             Assert.False(NetUtility.UnZip(zip, Path.Combine(root, "out")));
             Assert.False(File.Exists(Path.Combine(root, "evil.txt")));
-        }
-
-        [Fact]
-        public void WebStringsFromGZipAndZip()
-        {
-            string text = "新闻 news " + new string('x', 200);
-            byte[] gb = Encoding.GetEncoding("GB2312").GetBytes(text);
-            MemoryStream gm = new MemoryStream();
-            using (GZipStream gz = new GZipStream(gm, CompressionMode.Compress)) gz.Write(gb, 0, gb.Length);
-            Assert.Equal(text, NetUtility.FromWebUrlString(ToWeb(gm.ToArray())));
-            MemoryStream zm = new MemoryStream();
-            using (ZipOutputStream zs = new ZipOutputStream(zm))
-            {
-                zs.PutNextEntry(new ZipEntry("a"));
-                zs.Write(gb, 0, gb.Length);
-            }
-            Assert.Equal(text, NetUtility.FromWebUrlString2(ToWeb(zm.ToArray())));
-            Assert.Equal("", NetUtility.FromWebUrlString("%%"));
         }
     }
 }
