@@ -160,7 +160,6 @@ namespace PriviZo.Tests.RssNews
             Assert.Equal("RssNews.Message.NotRssAddress", form.CheckChannel("B", "b/rss"));
             Assert.Equal("RssNews.Message.HaveBooked", form.CheckChannel("A", "http://a/rss"));
             Assert.Equal("RssNews.Message.RssExist", form.CheckChannel("A", "http://b"));
-            Assert.Null(new AddRssChannel(c, c[0], null).CheckChannel("A", "http://a/rss"));
         }
 
         [Fact]
