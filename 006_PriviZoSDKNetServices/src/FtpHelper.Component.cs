@@ -6,16 +6,8 @@ namespace PriviZo.SDK.NetServices
     {
         public FtpHelper()
         {
-            // A component that cannot be created leaves FtpConnecttion null: every call then
-            // reads as not connected, and InitFtpComponent reports the failure.
-            try
-            {
-                FtpConnecttion = new FtpObject.CFtpObjClass();
-                FtpConnecttion.TransPercent += FtpConnecttion_TransPercent;
-            }
-            catch
-            {
-            }
+            FtpConnecttion = new FtpObject.CFtpObjClass();
+            FtpConnecttion.TransPercent += FtpConnecttion_TransPercent;
         }
 
         /// <summary>
