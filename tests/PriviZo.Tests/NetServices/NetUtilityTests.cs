@@ -22,6 +22,13 @@ namespace PriviZo.Tests.NetServices
         }
 
         [Fact]
+        public void Md5IsLowerHexWithLeadingZeros()
+        {
+            Assert.Equal("900150983cd24fb0d6963f7d28e17f72", NetUtility.MD5("abc"));
+            Assert.Equal("900150983cd24fb0d6963f7d28e17f72", NetUtility.MD5Encrypt("abc"));
+        }
+
+        [Fact]
         public void ZipAndUnZipFolder()
         {
             string root = Temp();
