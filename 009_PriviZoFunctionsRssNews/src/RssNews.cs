@@ -531,8 +531,11 @@ namespace PriviZo.Functions.RssNews
             if (currentChannels != null && this.lvChannel.SelectedItems.Count > 0)
             {
                 string Link = ((Channel)this.lvChannel.SelectedItems[0].Tag).Link;
-                // The link opens in the system's default browser. A null link becomes an empty string.
-                Process.Start(Link ?? string.Empty);
+                Process myProcess = new Process();
+                // The link is wrapped in quotes and any inner quote becomes %22, so the whole URL
+                // reaches the browser as a single argument. A null link becomes an empty string.
+                myProcess.StartInfo = new ProcessStartInfo("iexplore.exe", "\"" + (Link ?? string.Empty).Replace("\"", "%22") + "\"");
+                myProcess.Start();
             }
         }
 

@@ -6,6 +6,7 @@
 //   channels/<Site>/<ID>_<Title>/*.html   system channels and their news (the file name is the
 //                                          news title, its time of last write the news date),
 //   channels/<Site>/<ID>_<Title>/NdImages/ the pictures those news name,
+//   /rss/channel/<ID>                      a system channel's page (its link in the channel list),
 //   any other file                         served as it is by its URL path (RSS feeds, images).
 // Usage: NewsServer.exe <dataFolder> [port]
 using System;
@@ -108,6 +109,23 @@ namespace NewsServer
             else if (name == "package.aspx")
             {
                 Write(stream, "200 OK", "application/zip", Package(Param(query, "channel"), Param(query, "news")), DateTime.Now);
+            }
+            else if (path.StartsWith("/rss/channel/"))
+            {
+                // The channel's own page, the link given for it in the channel list.
+                string site;
+                string channel = FindChannel(name, out site);
+                if (channel == null)
+                {
+                    Write(stream, "404 Not Found", "text/plain", Encoding.UTF8.GetBytes("not found"), DateTime.Now);
+                    return;
+                }
+                StringBuilder page = new StringBuilder("<html><head><title>" + site + " - " + Path.GetFileName(channel).Split(new[] { '_' }, 2)[1] + "</title></head><body><ul>");
+                foreach (string news in Directory.GetFiles(channel, "*.html"))
+                {
+                    page.Append("<li>" + Path.GetFileNameWithoutExtension(news) + "</li>");
+                }
+                Write(stream, "200 OK", "text/html; charset=utf-8", Encoding.UTF8.GetBytes(page.Append("</ul></body></html>").ToString()), DateTime.Now);
             }
             else
             {
