@@ -185,7 +185,7 @@ namespace PriviZo.Tests.Record
             Memos.Items[2].Selected = true;
             List<string> seen = Answer(DialogResult.OK);
             Call("lvVoiceMemos_DoubleClick", Memos, EventArgs.Empty);
-            Assert.Equal(new[] { "No program on this computer plays \"" + Now.AddYears(-3).ToString("yyyyMMdd HHmmss") + "\"." }, seen);
+            Assert.Equal(new[] { "\"" + Now.AddYears(-3).ToString("yyyyMMdd HHmmss") + "\" is empty (zero length) and cannot be played." }, seen);
         }
 
         [Fact]
