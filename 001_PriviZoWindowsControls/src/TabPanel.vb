@@ -95,7 +95,6 @@ Public Class TabPanel
             Return m_nIndexSelected
         End Get
         Set(ByVal value As Integer)
-            If value < -1 OrElse value >= m_Pages.Count Then Throw New ArgumentOutOfRangeException("SelectedIndex")
             Dim changed As Boolean = value <> m_nIndexSelected
             m_nIndexSelected = value
             For i As Integer = 0 To m_Pages.Count - 1
