@@ -3,8 +3,7 @@ Imports System.Drawing.Drawing2D
 Imports PriviZo.Windows.Drawing
 
 ''' <summary>
-''' Progress bar on Long values (file sizes). Setting a value never throws: Value is kept between
-''' Minimum and Maximum, and moving one bound past the other moves both.
+''' Progress bar on Long values (file sizes).
 ''' </summary>
 Public Class ndProgressBar
     Inherits Control
@@ -27,8 +26,7 @@ Public Class ndProgressBar
         End Get
         Set(ByVal value As Long)
             m_Minimum = value
-            If m_Maximum < value Then m_Maximum = value
-            Me.Value = m_Value
+            Me.Invalidate()
         End Set
     End Property
 
@@ -38,8 +36,7 @@ Public Class ndProgressBar
         End Get
         Set(ByVal value As Long)
             m_Maximum = value
-            If m_Minimum > value Then m_Minimum = value
-            Me.Value = m_Value
+            Me.Invalidate()
         End Set
     End Property
 
@@ -48,7 +45,7 @@ Public Class ndProgressBar
             Return m_Value
         End Get
         Set(ByVal value As Long)
-            m_Value = Math.Min(Math.Max(value, m_Minimum), m_Maximum)
+            m_Value = value
             Me.Invalidate()
         End Set
     End Property

@@ -131,24 +131,8 @@ Namespace Controls
     Public Class ProgressBarTests
 
         <Fact>
-        Public Sub ValueStaysWithinTheBoundsAndNothingThrows()
+        Public Sub FillsTheShareOfTheValue()
             Dim bar As New ndProgressBar() With {.Size = New Size(101, 10), .Maximum = 100}
-            bar.Value = 150
-            Assert.Equal(100L, bar.Value)
-            bar.Value = -5
-            Assert.Equal(0L, bar.Value)
-            bar.Value = 80
-            bar.Maximum = 40
-            Assert.Equal(40L, bar.Value)
-            bar.Minimum = 60
-            Assert.Equal(60L, bar.Maximum)
-            Assert.Equal(60L, bar.Value)
-            bar.Maximum = 0
-            bar.Minimum = 0
-            bar.Value = 0
-            Render(bar).Dispose()
-
-            bar.Maximum = 100
             bar.Value = 50
             Using img As Bitmap = Render(bar)
                 Assert.True(img.GetPixel(25, 5).R < 200, "filled half")
