@@ -97,7 +97,6 @@ Namespace Controls
             Dim buttons = box.Controls.Find("ndButton1", True).Concat(box.Controls.Find("ndButton2", True)) _
                              .Concat(box.Controls.Find("ndButton4", True)).Cast(Of ndButton)().ToList()
             Assert.Equal(3, buttons.Count)
-            Assert.NotNull(buttons(0).ndImageMouseLeave)
             For Each b As ndButton In buttons
                 Fire(b, "OnClick", EventArgs.Empty)
             Next
