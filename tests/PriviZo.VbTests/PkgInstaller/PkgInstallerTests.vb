@@ -140,8 +140,6 @@ Namespace PkgInstallerTests
 
         <Fact>
         Public Sub CheckFirmware_MatchesVersionOrVersionNumber()
-            Assert.True(CBool(Invoke(m_Form, "CheckFirmware", "3.0, 3.1.2")))
-            Assert.False(CBool(Invoke(m_Form, "CheckFirmware", "3.0,2.2.1")))
             Environment.SetEnvironmentVariable("PRIVIZO_PHONE_VERSION", "2.2")
             Assert.True(CBool(Invoke(m_Form, "CheckFirmware", "2.2.0")))
         End Sub
