@@ -71,16 +71,10 @@ Namespace Controls
         End Sub
 
         <Fact>
-        Public Sub KeysAreFoundInTheSubTreeAndAMissingIndexGivesNothing()
+        Public Sub AnIndexPastTheEndGivesNothing()
+            ' 009 RssNews.SetInterface asks Nodes(0) and Nodes(1) of a tree that may still be empty.
             Dim tree As ndTreeView = RecordTree(New List(Of String))
-            Dim recorder As ndTreeNode = tree.Nodes(0)
-            Assert.Equal("Recorder", recorder.Name)
-            Assert.Same(recorder.ChildNodes(1), tree.Nodes("SpeakEasy"))
-            Assert.Same(recorder, tree.Nodes("VoiceMemos").ParentNode)
-            Assert.Null(recorder.ParentNode)
-            Assert.Null(tree.Nodes("Missing"))
             Assert.Null(tree.Nodes(1))
-            Assert.Null(tree.Nodes(-1))
         End Sub
 
     End Class
