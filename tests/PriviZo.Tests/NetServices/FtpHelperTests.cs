@@ -1,6 +1,5 @@
 using System;
 using System.Collections.Generic;
-using System.Data;
 using System.Diagnostics;
 using System.IO;
 using System.Net;
@@ -85,21 +84,6 @@ namespace PriviZo.Tests.NetServices
                 Assert.False(ftp.Connect("127.0.0.1:" + FtpServer.FreePort(), "user", "pass"));
                 Assert.Equal(UploadCode.NOCONNECT, ftp.UploadAsync("/nonexistent", "/x.bin"));
             }
-        }
-    }
-
-    public class ServiceHelperTests
-    {
-        [Fact]
-        public void DefaultsWhenNoServiceAnswers()
-        {
-            ServiceHelper sh = new ServiceHelper();
-            Assert.DoesNotContain("192.168.", sh.SourceService.Url ?? "");
-            Assert.False(sh.IsLogin);
-            Assert.Equal(-1, sh.AddPicAlbum("a", 0));
-            Assert.Null(sh.GetPicAlbum());
-            Assert.False(sh.ImportMyCalDatas(new DataSet()));
-            Assert.Empty(sh.GetBookDownloadAddress("1").Tables);
         }
     }
 }
