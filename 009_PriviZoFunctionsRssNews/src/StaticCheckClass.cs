@@ -296,7 +296,6 @@ namespace PriviZo.Functions.RssNews
             }
             catch
             {
-                isLoading = false;
             }
         }
 

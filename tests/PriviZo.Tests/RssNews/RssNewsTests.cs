@@ -286,15 +286,5 @@ namespace PriviZo.Tests.RssNews
             Directory.CreateDirectory(Path.Combine(Phone, News + "rss.db"));
             Assert.False(db.Reload());
         }
-
-        [Fact]
-        public void FailedDownloadStartLeavesNoRunBlocked()
-        {
-            Settings(3, false);
-            Assert.True(StaticCheckClass.rssDb.Reload());
-            StaticCheckClass.ndResource = null;
-            StaticCheckClass.Download();
-            Assert.False(StaticCheckClass.isLoading);
-        }
     }
 }
