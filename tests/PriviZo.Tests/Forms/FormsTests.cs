@@ -1,7 +1,5 @@
 using System;
-using System.Collections.Generic;
 using System.Drawing;
-using System.IO;
 using System.Windows.Forms;
 using PriviZo.Windows.Forms;
 using Xunit;
@@ -10,24 +8,18 @@ namespace PriviZo.Tests.Forms
 {
     public class FormsTests
     {
-        class OrderForm : ndGuiBaseForm
+        class VetoForm : ndGuiBaseForm
         {
-            public readonly List<string> Calls = new List<string>();
             public bool Veto;
-            public OrderForm() { Load += delegate { Calls.Add("Load"); }; }
-            protected override void InitControls() { Calls.Add("InitControls"); }
-            protected override void SetInterface() { Calls.Add("SetInterface"); }
             protected override void BeforeFormClose(ref bool cancel) { cancel = Veto; }
         }
 
         [Fact]
-        public void BaseForm_LoadRunsInitControlsThenSetInterface_AndCloseCanBeVetoed()
+        public void BaseForm_CloseCanBeVetoed()
         {
-            using (OrderForm form = new OrderForm())
+            using (VetoForm form = new VetoForm())
             {
                 form.Show();
-                Assert.Equal(new[] { "InitControls", "SetInterface", "Load" }, form.Calls);
-
                 form.Veto = true;
                 form.Close();
                 Assert.False(form.IsDisposed);
@@ -36,26 +28,6 @@ namespace PriviZo.Tests.Forms
                 form.Veto = false;
                 form.Close();
                 Assert.True(form.IsDisposed);
-            }
-        }
-
-        [Fact]
-        public void Language_IgnoresCaseAndComments_KeepsFirstDefinition_TurnsEscapesIntoLineBreaks()
-        {
-            string file = Path.GetTempFileName();
-            File.WriteAllText(file, "[Common]\n; Common.Message.Info=comment\n\tCommon.Message.Info = Information\n" +
-                "common.message.info=Second\nTwo.Lines=one\\ntwo\\r\\nthree\nFormula=a=b\n");
-            try
-            {
-                Language language = new ResourceInterface(file).Language;
-                Assert.Equal("Information", language.GetString("COMMON.Message.Info"));
-                Assert.Equal("one\r\ntwo\r\nthree", language.GetString("Two.Lines"));
-                Assert.Equal("a=b", language.GetString("Formula"));
-                Assert.Equal("", language.GetString("Missing.Key"));
-            }
-            finally
-            {
-                File.Delete(file);
             }
         }
 

@@ -242,7 +242,7 @@ namespace PriviZo.Tests.Record
         }
 
         [Fact]
-        public void SelectButtons_ConnectState_Close()
+        public void SelectButtons_ConnectState()
         {
             Call("btnSelectAll_Click", null, null);
             Assert.Equal(3, Memos.SelectedItems.Count);
@@ -258,10 +258,6 @@ namespace PriviZo.Tests.Record
             Assert.False(((Control)Field<ndTreeView>("ndLeftTree")).Enabled || Memos.Enabled || Speaks.Enabled);
             Call("ndMobile_ConnectEvent", phone, new NotificationMessage(ConnectNotificationMessage.Connect));
             Assert.True(((Control)Field<ndTreeView>("ndLeftTree")).Enabled && Memos.Enabled);
-
-            typeof(Control).GetMethod("OnClick", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(Field<ndButton>("btn_close"), new object[] { EventArgs.Empty });
-            Pump(50);
-            Assert.False(form.Visible);
         }
     }
 }

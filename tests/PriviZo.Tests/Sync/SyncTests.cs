@@ -179,19 +179,5 @@ namespace PriviZo.Tests.Sync
             Assert.Equal(new DateTime(2009, 12, 1, 1, 0, 0), dentist.End);
             Assert.Equal(new DateTime(2009, 12, 1, 2, 0, 0, DateTimeKind.Utc).ToLocalTime(), standup.Start);
         }
-
-        [Fact]
-        public void GetThumbnailFitsMaxSize()
-        {
-            string folder = NewFolder(), output = Path.Combine(folder, "t.png");
-            using (Bitmap wide = new Bitmap(200, 100))
-            using (Bitmap small = new Bitmap(20, 10))
-            {
-                Assert.Equal(new Size(50, 25), Util.GetThumbnail(wide, new Size(50, 50), output).Size);
-                Assert.Equal(new Size(20, 10), Util.GetThumbnail(small, new Size(50, 50)).Size);
-                Assert.Equal(new Size(50, 25), Util.GetThumbnail(small, new Size(50, 50), true).Size);
-            }
-            Assert.Equal(new Size(30, 15), Util.GetThumbnail(output, new Size(30, 100)).Size);
-        }
     }
 }

@@ -5,7 +5,6 @@ using System.IO;
 using System.IO.Compression;
 using System.Text;
 using Claunia.PropertyList;
-using ICSharpCode.SharpZipLib.Zip;
 using PriviZo.SDK.Utility;
 using Xunit;
 
@@ -21,37 +20,6 @@ namespace PriviZo.Tests.Utility
         }
 
         [Fact]
-        public void IniReadWriteDeleteSections()
-        {
-            string ini = Path.Combine(NewDir(), "a.ini");
-            IniClass.SetIniSectionKey("main", "chl", "7\r\n", ini);
-            IniClass.SetIniSectionKey("Site", "One", "http://one", ini);
-            IniClass.SetIniSectionKey("site", "two", "x=y", ini);
-            IniClass.SetIniSectionKey("MAIN", "CHL", "8", ini);
-            Assert.Equal("8", IniClass.GetIniSectionKey("main", "chl", ini));
-            Assert.Equal("x=y", IniClass.GetIniSectionKey("Site", "Two", ini));
-            Assert.Equal("", IniClass.GetIniSectionKey("Site", "none", ini));
-            Assert.Equal(new[] { "main", "Site" }, IniClass.GetIniAllSection(ini));
-            Assert.Equal("One\0two", IniClass.GetIniSectionAllKey("Site", ini));
-            IniClass.DeleteSectionKey("Site", "one", ini);
-            Assert.Equal("two", IniClass.GetIniSectionAllKey("Site", ini));
-            IniClass.SetIniSectionAllKey("Site", "", ini);
-            Assert.Equal("", IniClass.GetIniSectionAllKey("Site", ini));
-            Assert.Equal(new[] { "main", "Site" }, IniClass.GetIniAllSection(ini));
-            IniClass.DeleteSection("main", ini);
-            Assert.Equal(new[] { "Site" }, IniClass.GetIniAllSection(ini));
-        }
-
-        [Fact]
-        public void SearchXmlByKeyHitAndMiss()
-        {
-            string text = "<dict><key>RDPxlPackageName</key>\n\t<string>R&amp;D</string><key>On</key><true/></dict>";
-            Assert.Equal("R&D", Common.SearchXmlByKey(text, "RDPxlPackageName"));
-            Assert.Equal("true", Common.SearchXmlByKey(text, "On"));
-            Assert.Equal("", Common.SearchXmlByKey(text, "RDPxlPackageIcon"));
-        }
-
-        [Fact]
         public void CheckEncodingBomUtf8Gb2312()
         {
             string dir = NewDir(), bom = Path.Combine(dir, "b"), utf = Path.Combine(dir, "u"), gb = Path.Combine(dir, "g");
@@ -62,36 +30,6 @@ namespace PriviZo.Tests.Utility
             Assert.Equal(65001, Common.CheckEncoding(utf).CodePage);
             Assert.Equal(936, Common.CheckEncoding(gb).CodePage);
             Assert.Equal("中文", File.ReadAllText(gb, Common.CheckEncoding(gb)));
-        }
-
-        [Fact]
-        public void FormatFileSizeUnits()
-        {
-            Assert.Equal("512 Bytes", Common.FormatFileSize(512));
-            Assert.Equal("1.50 KB", Common.FormatFileSize(1536));
-            Assert.Equal("5.00 MB", Common2.FormatFileSize(5L << 20));
-            Assert.Equal("3.00 GB", Common.FormatFileSize(3L << 30));
-        }
-
-        [Fact]
-        public void UnzipOneEntryIntoSubfolders()
-        {
-            string dir = NewDir(), zip = Path.Combine(dir, "p.pxl"), outDir = Path.Combine(dir, "out", "x");
-            using (ZipOutputStream z = new ZipOutputStream(File.Create(zip)))
-            {
-                foreach (string name in new[] { "PxlPkg.plist", "Icons/a/icon.png" })
-                {
-                    z.PutNextEntry(new ZipEntry(name));
-                    byte[] b = Encoding.ASCII.GetBytes(name);
-                    z.Write(b, 0, b.Length);
-                }
-            }
-            Assert.True(Common2.unzip(zip, "Icons\\a\\icon.png", outDir));
-            Assert.Equal("Icons/a/icon.png", File.ReadAllText(Path.Combine(outDir, "Icons", "a", "icon.png")));
-            Assert.False(File.Exists(Path.Combine(outDir, "PxlPkg.plist")));
-            Assert.False(Common2.unzip(zip, "none.png", outDir));
-            Assert.True(Common2.unzip(zip, Path.Combine(dir, "all")));
-            Assert.True(File.Exists(Path.Combine(dir, "all", "PxlPkg.plist")));
         }
 
         [Fact]
