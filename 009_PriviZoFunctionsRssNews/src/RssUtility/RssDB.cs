@@ -84,7 +84,7 @@ namespace PriviZo.Functions.RssNews.RssUtility
         {
             // Closes the connection, deletes the local copy, then either downloads the phone
             // database or creates a new one. It returns false when the phone is missing or
-            // disconnected, or when an exception occurs.
+            // disconnected, when the phone database cannot be downloaded, or when an exception occurs.
             bool bRet = false;
             try
             {
