@@ -20,7 +20,9 @@ namespace PriviZo.SDK.Utility
             {
                 int i = pair.IndexOf('=');
                 if (i > 0 && string.Equals(pair.Substring(0, i).Trim(), key, StringComparison.OrdinalIgnoreCase))
+                {
                     return pair.Substring(i + 1);
+                }
             }
             return "";
         }
@@ -38,7 +40,10 @@ namespace PriviZo.SDK.Utility
         public static string SearchXmlByKey(string text, string key)
         {
             Match m = Regex.Match(text ?? "", "<key>\\s*" + Regex.Escape(key) + "\\s*</key>\\s*<(\\w+)\\s*(/>|>(.*?)</\\1>)", RegexOptions.Singleline);
-            if (!m.Success) return "";
+            if (!m.Success)
+            {
+                return "";
+            }
             return m.Groups[2].Value == "/>" ? m.Groups[1].Value : System.Net.WebUtility.HtmlDecode(m.Groups[3].Value);
         }
 
@@ -46,9 +51,18 @@ namespace PriviZo.SDK.Utility
         public static Encoding CheckEncoding(string path)
         {
             byte[] b = File.Exists(path) ? File.ReadAllBytes(path) : new byte[0];
-            if (b.Length >= 3 && b[0] == 0xEF && b[1] == 0xBB && b[2] == 0xBF) return Encoding.UTF8;
-            if (b.Length >= 2 && b[0] == 0xFF && b[1] == 0xFE) return Encoding.Unicode;
-            if (b.Length >= 2 && b[0] == 0xFE && b[1] == 0xFF) return Encoding.BigEndianUnicode;
+            if (b.Length >= 3 && b[0] == 0xEF && b[1] == 0xBB && b[2] == 0xBF)
+            {
+                return Encoding.UTF8;
+            }
+            if (b.Length >= 2 && b[0] == 0xFF && b[1] == 0xFE)
+            {
+                return Encoding.Unicode;
+            }
+            if (b.Length >= 2 && b[0] == 0xFE && b[1] == 0xFF)
+            {
+                return Encoding.BigEndianUnicode;
+            }
             try
             {
                 new UTF8Encoding(false, true).GetString(b);
@@ -63,11 +77,18 @@ namespace PriviZo.SDK.Utility
         /// <summary>"N Bytes", "x.xx KB", "x.xx MB" or "x.xx GB".</summary>
         public static string FormatFileSize(long size)
         {
-            if (size < 1024) return size + " Bytes";
+            if (size < 1024)
+            {
+                return size + " Bytes";
+            }
             string[] units = { "KB", "MB", "GB" };
             double value = size / 1024.0;
             int i = 0;
-            while (value >= 1024 && i < units.Length - 1) { value /= 1024; i++; }
+            while (value >= 1024 && i < units.Length - 1)
+            {
+                value /= 1024;
+                i++;
+            }
             return value.ToString("0.00", CultureInfo.InvariantCulture) + " " + units[i];
         }
 
@@ -98,8 +119,14 @@ namespace PriviZo.SDK.Utility
         {
             try
             {
-                if (Environment.OSVersion.Platform == PlatformID.Win32NT) Process.Start("explorer.exe", "\"" + path + "\"");
-                else Process.Start("xdg-open", "\"" + path.Replace('\\', '/') + "\"");
+                if (Environment.OSVersion.Platform == PlatformID.Win32NT)
+                {
+                    Process.Start("explorer.exe", "\"" + path + "\"");
+                }
+                else
+                {
+                    Process.Start("xdg-open", "\"" + path.Replace('\\', '/') + "\"");
+                }
             }
             catch (Exception ex)
             {
@@ -134,13 +161,22 @@ namespace PriviZo.SDK.Utility
             int IComparer.Compare(object x, object y)
             {
                 int result;
-                if (Compare != null) result = Compare(x, y);
+                if (Compare != null)
+                {
+                    result = Compare(x, y);
+                }
                 else
                 {
                     string a = Text(x), b = Text(y);
                     double da, db;
-                    if (IsNumber && double.TryParse(a, out da) && double.TryParse(b, out db)) result = da.CompareTo(db);
-                    else result = string.Compare(a, b, StringComparison.CurrentCulture);
+                    if (IsNumber && double.TryParse(a, out da) && double.TryParse(b, out db))
+                    {
+                        result = da.CompareTo(db);
+                    }
+                    else
+                    {
+                        result = string.Compare(a, b, StringComparison.CurrentCulture);
+                    }
                 }
                 return Ascending ? result : -result;
             }

@@ -28,7 +28,10 @@ namespace PriviZo.SDK.Utility
             using (ZipFile zip = new ZipFile(zipFile))
             {
                 ZipEntry entry = zip.Cast<ZipEntry>().FirstOrDefault(e => e.IsFile && string.Equals(e.Name, name, StringComparison.OrdinalIgnoreCase));
-                if (entry == null) return false;
+                if (entry == null)
+                {
+                    return false;
+                }
                 string target = Path.Combine(outDir, name.Replace('/', Path.DirectorySeparatorChar));
                 Directory.CreateDirectory(Path.GetDirectoryName(target));
                 using (Stream input = zip.GetInputStream(entry))
@@ -103,7 +106,10 @@ namespace PriviZo.SDK.Utility
         {
             try
             {
-                if (!File.Exists(dllFile)) return null;
+                if (!File.Exists(dllFile))
+                {
+                    return null;
+                }
                 Type type = Assembly.LoadFrom(dllFile).GetTypes().FirstOrDefault(t => t.FullName == className || t.Name == className);
                 return type == null ? null : Activator.CreateInstance(type, args);
             }
@@ -117,7 +123,10 @@ namespace PriviZo.SDK.Utility
         /// <summary>Calls the method by name; null when obj is null.</summary>
         public static object ndCallByName(object obj, string memberName, enmCallType callType, object[] args)
         {
-            if (obj == null) return null;
+            if (obj == null)
+            {
+                return null;
+            }
             return obj.GetType().InvokeMember(memberName, BindingFlags.Public | BindingFlags.NonPublic | BindingFlags.Instance | BindingFlags.InvokeMethod, null, obj, args);
         }
     }

@@ -24,8 +24,14 @@ namespace PriviZo.SDK.Utility
         {
             List<string> lines = Read(iniPath);
             int i = Find(lines, section, key);
-            if (i >= 0) lines[i] = key + "=" + value;
-            else lines.Insert(SectionEnd(lines, section, true), key + "=" + value);
+            if (i >= 0)
+            {
+                lines[i] = key + "=" + value;
+            }
+            else
+            {
+                lines.Insert(SectionEnd(lines, section, true), key + "=" + value);
+            }
             return Write(iniPath, lines);
         }
 
@@ -40,7 +46,10 @@ namespace PriviZo.SDK.Utility
         {
             List<string> lines = Read(iniPath);
             int start = SectionStart(lines, section);
-            if (start < 0) return "";
+            if (start < 0)
+            {
+                return "";
+            }
             return string.Join("\0", lines.Skip(start + 1).Take(SectionEnd(lines, section, false) - start - 1)
                 .Where(l => l.Contains("=")).Select(l => l.Substring(0, l.IndexOf('=')).Trim()).ToArray());
         }
@@ -64,7 +73,10 @@ namespace PriviZo.SDK.Utility
         {
             List<string> lines = Read(iniPath);
             int start = SectionStart(lines, section);
-            if (start < 0) return true;
+            if (start < 0)
+            {
+                return true;
+            }
             lines.RemoveRange(start, SectionEnd(lines, section, false) - start);
             return Write(iniPath, lines);
         }
@@ -73,7 +85,10 @@ namespace PriviZo.SDK.Utility
         {
             List<string> lines = Read(iniPath);
             int i = Find(lines, section, key);
-            if (i < 0) return true;
+            if (i < 0)
+            {
+                return true;
+            }
             lines.RemoveAt(i);
             return Write(iniPath, lines);
         }
@@ -102,27 +117,45 @@ namespace PriviZo.SDK.Utility
                 return lines.Count;
             }
             int end = lines.FindIndex(start + 1, IsHeader);
-            if (end < 0) end = lines.Count;
-            if (forInsert) while (end > start + 1 && lines[end - 1].Trim().Length == 0) end--;
+            if (end < 0)
+            {
+                end = lines.Count;
+            }
+            if (forInsert)
+            {
+                while (end > start + 1 && lines[end - 1].Trim().Length == 0)
+                {
+                    end--;
+                }
+            }
             return end;
         }
 
         private static int Find(List<string> lines, string section, string key)
         {
             int start = SectionStart(lines, section);
-            if (start < 0) return -1;
+            if (start < 0)
+            {
+                return -1;
+            }
             int end = SectionEnd(lines, section, false);
             for (int i = start + 1; i < end; i++)
             {
                 int eq = lines[i].IndexOf('=');
-                if (eq > 0 && string.Equals(lines[i].Substring(0, eq).Trim(), key, StringComparison.OrdinalIgnoreCase)) return i;
+                if (eq > 0 && string.Equals(lines[i].Substring(0, eq).Trim(), key, StringComparison.OrdinalIgnoreCase))
+                {
+                    return i;
+                }
             }
             return -1;
         }
 
         private static List<string> Read(string iniPath)
         {
-            if (!File.Exists(iniPath)) return new List<string>();
+            if (!File.Exists(iniPath))
+            {
+                return new List<string>();
+            }
             return File.ReadAllLines(iniPath, Common.CheckEncoding(iniPath)).ToList();
         }
 

@@ -22,7 +22,10 @@ namespace PriviZo.SDK.Utility
             {
                 using (SQLiteCommand cmd = new SQLiteCommand(sql, conn, tran))
                 {
-                    if (parameters != null) cmd.Parameters.AddRange(parameters);
+                    if (parameters != null)
+                    {
+                        cmd.Parameters.AddRange(parameters);
+                    }
                     return cmd.ExecuteNonQuery();
                 }
             }

@@ -37,8 +37,14 @@ namespace PriviZo.SDK.Utility
                     height = ReadInt(data, pos + 12);
                     colorType = data[pos + 17];
                 }
-                else if (type == "IDAT") idat.Write(data, pos + 8, length);
-                else if (type == "IEND") break;
+                else if (type == "IDAT")
+                {
+                    idat.Write(data, pos + 8, length);
+                }
+                else if (type == "IEND")
+                {
+                    break;
+                }
                 pos += 12 + length;
             }
             int bpp = colorType == 6 ? 4 : 3, stride = width * bpp;
@@ -46,7 +52,9 @@ namespace PriviZo.SDK.Utility
             idat.Position = 0;
             using (DeflateStream inflate = new DeflateStream(idat, CompressionMode.Decompress))
             {
-                for (int read = 0, n; read < raw.Length && (n = inflate.Read(raw, read, raw.Length - read)) > 0; read += n) { }
+                for (int read = 0, n; read < raw.Length && (n = inflate.Read(raw, read, raw.Length - read)) > 0; read += n)
+                {
+                }
             }
             byte[] pixels = new byte[width * height * 4];
             byte[] prev = new byte[stride], line = new byte[stride];
@@ -66,14 +74,19 @@ namespace PriviZo.SDK.Utility
                 {
                     int o = (y * width + x) * 4, alpha = bpp == 4 ? line[x * bpp + 3] : 255;
                     for (int k = 0; k < 3; k++)
+                    {
                         pixels[o + k] = (byte)(alpha == 0 ? 0 : Math.Min(255, line[x * bpp + k] * 255 / alpha));
+                    }
                     pixels[o + 3] = (byte)alpha;
                 }
                 byte[] t = prev; prev = line; line = t;
             }
             Bitmap bitmap = new Bitmap(width, height, PixelFormat.Format32bppArgb);
             BitmapData bits = bitmap.LockBits(new Rectangle(0, 0, width, height), ImageLockMode.WriteOnly, PixelFormat.Format32bppArgb);
-            for (int y = 0; y < height; y++) Marshal.Copy(pixels, y * width * 4, bits.Scan0 + y * bits.Stride, width * 4);
+            for (int y = 0; y < height; y++)
+            {
+                Marshal.Copy(pixels, y * width * 4, bits.Scan0 + y * bits.Stride, width * 4);
+            }
             bitmap.UnlockBits(bits);
             return bitmap;
         }

@@ -59,8 +59,14 @@ namespace PriviZo.Functions.Calendar
         /// </summary>
         Rectangle TimeRect(int d, DateTime day, DateTime from, DateTime to)
         {
-            if (from < day) from = day;
-            if (to > day.AddDays(1)) to = day.AddDays(1);
+            if (from < day)
+            {
+                from = day;
+            }
+            if (to > day.AddDays(1))
+            {
+                to = day.AddDays(1);
+            }
             int top = TimeToY(day, from);
             return new Rectangle(this.m_Rect.X + d * ColumnWidth, top, ColumnWidth, TimeToY(day, to) - top);
         }
@@ -121,7 +127,10 @@ namespace PriviZo.Functions.Calendar
                     }
                     item.SortIndex = lane;
                     group.Add(item);
-                    if (item.EndDate > groupEnd) groupEnd = item.EndDate;
+                    if (item.EndDate > groupEnd)
+                    {
+                        groupEnd = item.EndDate;
+                    }
                 }
                 PlaceGroup(group, laneEnds.Count, d, day);
             }

@@ -317,7 +317,9 @@ namespace PriviZo.Functions.RssNews
         static void rssFile_DeleteFinish()
         {
             if (OnWindowThread(new RssFileManage.DeleteFinishHandler(rssFile_DeleteFinish)))
+            {
                 return;
+            }
             try
             {
                 if (rssTipUpload != null)
@@ -338,7 +340,9 @@ namespace PriviZo.Functions.RssNews
         static void rssFile_DeleteProgress(string channel, string file)
         {
             if (OnWindowThread(new RssFileManage.DeleteProgressHandler(rssFile_DeleteProgress), channel, file))
+            {
                 return;
+            }
             try
             {
                 // The delete tip is created on the first callback after feed_ReadFinish arms the
@@ -372,7 +376,9 @@ namespace PriviZo.Functions.RssNews
         static void feed_ReadProgress(string siteName, string channelName, int currentCount, int totalCount, string subTitle, int subCount, int subTotalCount, int type)
         {
             if (OnWindowThread(new Feed.FeedReadProgressHandler(feed_ReadProgress), siteName, channelName, currentCount, totalCount, subTitle, subCount, subTotalCount, type))
+            {
                 return;
+            }
             try
             {
                 if (rssTip != null)
@@ -423,7 +429,9 @@ namespace PriviZo.Functions.RssNews
         static void feed_ReadFinish(Sites sites, int updateCount, int timeOutCount, int noUpdateCount)
         {
             if (OnWindowThread(new Feed.FeedReadFinishHandler(feed_ReadFinish), sites, updateCount, timeOutCount, noUpdateCount))
+            {
                 return;
+            }
             // Shows the summary. Then, if there are updates and the user agrees, it uploads the
             // news, deletes expired news on the phone, saves the site state and clears the cache.
             try

@@ -33,12 +33,16 @@ namespace PriviZo.Windows.Forms
                     line = line.Trim().Replace("\t", "");
                     int offset = line.IndexOf('=');
                     if (line.Length == 0 || "';/".IndexOf(line[0]) >= 0 || offset < 0)
+                    {
                         continue;
+                    }
                     string key = line.Substring(0, offset).Trim().ToLower();
                     string value = line.Substring(offset + 1).TrimStart()
                         .Replace("\\r\\n", "\r\n").Replace("\\r", "\r\n").Replace("\\n", "\r\n");
                     if (!m_Texts.ContainsKey(key))
+                    {
                         m_Texts.Add(key, value);
+                    }
                 }
             }
         }

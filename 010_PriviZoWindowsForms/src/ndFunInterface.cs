@@ -46,9 +46,13 @@ namespace PriviZo.Windows.Forms
             }
             Form form = (Form)Activator.CreateInstance(TargetForm, ndMobile, ndResource);
             if (Model)
+            {
                 form.ShowDialog();
+            }
             else
+            {
                 form.Show();
+            }
             return form;
         }
     }

@@ -28,14 +28,22 @@ namespace PriviZo.Windows.Forms
         public Image ndGuiBackground
         {
             get { return m_Background; }
-            set { m_Background = value; Invalidate(); }
+            set
+            {
+                m_Background = value;
+                Invalidate();
+            }
         }
 
         [Category("PriviZo"), Description("Cut of the skin image (left,top,right,bottom)")]
         public string ndSplit
         {
             get { return m_Split; }
-            set { m_Split = value; Invalidate(); }
+            set
+            {
+                m_Split = value;
+                Invalidate();
+            }
         }
 
         /// <summary>Builds the controls; runs on Load before SetInterface.</summary>
@@ -84,23 +92,31 @@ namespace PriviZo.Windows.Forms
         {
             base.OnMouseDown(e);
             if (e.Button == MouseButtons.Left)
+            {
                 m_DragStart = e.Location;
+            }
         }
 
         protected override void OnMouseMove(MouseEventArgs e)
         {
             base.OnMouseMove(e);
             if (e.Button == MouseButtons.Left && WindowState == FormWindowState.Normal)
+            {
                 Location = new Point(Location.X + e.X - m_DragStart.X, Location.Y + e.Y - m_DragStart.Y);
+            }
         }
 
         protected override void OnPaintBackground(PaintEventArgs e)
         {
             base.OnPaintBackground(e);
             if (m_Background != null)
+            {
                 PriviZo.Windows.Drawing.ndDrawing.DrawSplitImage(e.Graphics, m_Background, ClientRectangle, m_Split);
+            }
             if (!string.IsNullOrEmpty(Text))
+            {
                 TextRenderer.DrawText(e.Graphics, Text, Font, new Point(12, 8), ForeColor);
+            }
         }
     }
 }
