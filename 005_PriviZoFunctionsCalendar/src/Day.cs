@@ -82,11 +82,15 @@ namespace PriviZo.Functions.Calendar
         }
 
         /// <summary>
-        /// m_region must be set before Dispose, or a NullReferenceException is thrown.
+        /// Releases the region, when one was set, and the font.
         /// </summary>
         public void Dispose()
         {
-            m_region.Dispose();
+            if (m_region != null)
+            {
+                m_region.Dispose();
+            }
+            m_font.Dispose();
         }
     }
 }

@@ -35,12 +35,15 @@ namespace PriviZo.Functions.Calendar
 		}
 
 		/// <summary>
-		/// Disposes the stored region; m_region is never assigned in the constructor, so this
-		/// throws if no region was set first.
+		/// Releases the region, when one was set, and the font.
 		/// </summary>
 		public void Dispose()
 		{
-			m_region.Dispose();
+			if (m_region != null)
+			{
+				m_region.Dispose();
+			}
+			m_font.Dispose();
 		}
 	}
 }

@@ -76,11 +76,15 @@ namespace PriviZo.Functions.Calendar
         #endregion
 
         /// <summary>
-        /// m_region must be assigned first, or Dispose throws.
+        /// Releases the region, when one was set, and the font.
         /// </summary>
         public void Dispose()
         {
-            m_region.Dispose();
+            if (m_region != null)
+            {
+                m_region.Dispose();
+            }
+            m_font.Dispose();
         }
     }
 }

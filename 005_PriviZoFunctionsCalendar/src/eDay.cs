@@ -20,7 +20,7 @@ namespace PriviZo.Functions.Calendar
         /// Color of the more button shown when a day holds more events than fit.
         /// </summary>
         private Color m_MoreColor = Color.Black;
-        private Font m_font = new Font("Arial", 8.25f, FontStyle.Bold);
+        private Font m_font;
         private ContentAlignment m_textAlign = ContentAlignment.MiddleCenter;
 
         private bool m_selection = false;
@@ -168,7 +168,7 @@ namespace PriviZo.Functions.Calendar
         private System.Drawing.Color m_backColor = Color.BlueViolet;
         private Color m_textColor = Color.Black;
         private Color m_SelectColor = Color.Blue;
-        private Font m_font = new Font("Arial", 8.25f, FontStyle.Bold);
+        private Font m_font;
 
         private ContentAlignment m_textAlign = ContentAlignment.MiddleCenter;
         private bool m_selection = false;
@@ -283,11 +283,14 @@ namespace PriviZo.Functions.Calendar
         }
 
         /// <summary>
-        /// Disposes only the region; a NullReferenceException is thrown if it was never assigned.
+        /// Releases the region, when one was set; the font is the calendar's EventFont.
         /// </summary>
         public void Dispose()
         {
-            m_region.Dispose();
+            if (m_region != null)
+            {
+                m_region.Dispose();
+            }
         }
 
         #endregion

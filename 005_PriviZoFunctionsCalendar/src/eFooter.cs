@@ -38,11 +38,15 @@ namespace PriviZo.Functions.Calendar
 		}
 
 		/// <summary>
-		/// Throws if m_region was never assigned before disposing.
+		/// Releases the region, when one was set, and the font.
 		/// </summary>
 		public void Dispose()
 		{
-			m_region.Dispose();
+			if (m_region != null)
+			{
+				m_region.Dispose();
+			}
+			m_font.Dispose();
 		}
 	}
 }

@@ -16,10 +16,9 @@ namespace PriviZo.Functions.Calendar
 		private Color m_backColor = SystemColors.ActiveCaption;
 		private Color m_foreColor = SystemColors.ActiveCaptionText;
 		/// <summary>
-		/// Both defaults here are replaced in the constructor, which sets its own color and an 8.25
-		/// bold font.
+		/// The constructor replaces the colors above and sets the font, 8.25 bold.
 		/// </summary>
-		private Font m_font = new Font("Arial", (float)18, FontStyle.Bold);
+		private Font m_font;
 		private ContentAlignment m_textAlign = ContentAlignment.MiddleCenter;
 		private bool m_yearSelector = true;
 		private bool m_monthSelector = true;
@@ -77,11 +76,15 @@ namespace PriviZo.Functions.Calendar
 		internal bool MonthSelector { set; get; }
 		
 		/// <summary>
-		/// Throws if m_region was never assigned, since the constructor does not create one.
+		/// Releases the region, when one was set, and the font.
 		/// </summary>
 		public void Dispose()
 		{
-			m_region.Dispose();
+			if (m_region != null)
+			{
+				m_region.Dispose();
+			}
+			m_font.Dispose();
 		}
 	}
 }

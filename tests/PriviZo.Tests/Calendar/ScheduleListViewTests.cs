@@ -142,6 +142,19 @@ namespace PriviZo.Tests.Calendar
         }
 
         [Fact]
+        public void MonthPartsDisposeBeforeAnyRegionIsSet()
+        {
+            ndMonthCalendar calendar = new ndMonthCalendar();
+            ndMonthEvent events = new ndMonthEvent();
+            IDisposable[] parts = { new Header(calendar), new Footer(calendar), new eHeader(events),
+                new PriviZo.Functions.Calendar.Day(calendar), new WeekNumber(calendar), new eFooter(events), new Event(events, null) };
+            foreach (IDisposable part in parts)
+            {
+                part.Dispose();
+            }
+        }
+
+        [Fact]
         public void VFileReaderSplitsWholeEntries()
         {
             string one = "BEGIN:VCALENDAR\r\nBEGIN:VEVENT\r\nSUMMARY:A\r\nEND:VEVENT\r\nEND:VCALENDAR";
