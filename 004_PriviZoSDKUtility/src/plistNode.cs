@@ -179,10 +179,10 @@ namespace PriviZo.SDK.Utility
             // Walks back and forward to the name's occurrences to include the angle brackets;
             // FullXML stays empty when either search misses.
             pos = plist.LastIndexOf(m_Name, pos) - 1;
-            endpos = plist.IndexOf(m_Name, endpos) + m_Name.Length + 1;
+            endpos = plist.IndexOf(m_Name, endpos);
             if (pos > -1 && endpos > pos)
             {
-                m_FullXML = plist.Substring(pos, endpos - pos);
+                m_FullXML = plist.Substring(pos, endpos + m_Name.Length + 1 - pos);
             }
 
         }
@@ -257,15 +257,15 @@ namespace PriviZo.SDK.Utility
                 while (endpos < m_Memo.Length && m_Memo.ElementAt(endpos) != '>')
                 {
                     endpos++;
-                    if (m_Memo.ElementAt(endpos) == '\'')
+                    if (endpos < m_Memo.Length && m_Memo.ElementAt(endpos) == '\'')
                     {
                         endpos++;
-                        while (m_Memo.ElementAt(endpos) != '\'') endpos++;
+                        while (endpos < m_Memo.Length && m_Memo.ElementAt(endpos) != '\'') endpos++;
                     }
-                    if (m_Memo.ElementAt(endpos) == '\"')
+                    if (endpos < m_Memo.Length && m_Memo.ElementAt(endpos) == '\"')
                     {
                         endpos++;
-                        while (m_Memo.ElementAt(endpos) != '\"') endpos++;
+                        while (endpos < m_Memo.Length && m_Memo.ElementAt(endpos) != '\"') endpos++;
                     }
                 }
                 if (endpos >= m_Memo.Length) return "";
@@ -304,10 +304,10 @@ namespace PriviZo.SDK.Utility
                 while (endpos < m_Memo.Length && m_Memo.ElementAt(endpos) != '>')
                 {
                     endpos++;
-                    if (m_Memo.ElementAt(endpos) == '\'')
+                    if (endpos < m_Memo.Length && m_Memo.ElementAt(endpos) == '\'')
                     {
                         endpos++;
-                        while (m_Memo.ElementAt(endpos) != '\'') endpos++;
+                        while (endpos < m_Memo.Length && m_Memo.ElementAt(endpos) != '\'') endpos++;
                     }
                 }
                 if (endpos >= m_Memo.Length) return "";

@@ -77,12 +77,18 @@ namespace PriviZo.Tests.Utility
         public void PlistKeysTwoLevelsDown()
         {
             string file = Path.Combine(NewDir(), "message");
-            File.WriteAllText(file, "<?xml version=\"1.0\" encoding=\"UTF-8\"?>\n<plist version=\"1.0\">\n<array>\n\t<dict>\n\t\t<key>operate</key>\n\t\t<string>Cofirm</string>\n\t\t<key>flag</key>\n\t\t<true/>\n\t\t<key>param0</key>\n\t\t<string>Go on?</string>\n\t</dict>\n</array>\n</plist>\n");
+            string text = "<?xml version=\"1.0\" encoding=\"UTF-8\"?>\n<plist version=\"1.0\">\n<array>\n\t<dict>\n\t\t<key>operate</key>\n\t\t<string>Cofirm</string>\n\t\t<key>flag</key>\n\t\t<true/>\n\t\t<key>param0</key>\n\t\t<string>Go on?</string>\n\t</dict>\n</array>\n</plist>\n";
+            File.WriteAllText(file, text);
             plistNode dict = new plistDocument(file).DocumentElement.ChildNodes[0].ChildNodes[0];
             Assert.Equal("Cofirm", dict.Keys["operate"].Value);
             Assert.Equal("Go on?", dict.Keys["param0"].Value);
             Assert.Equal("true", dict.Keys["flag"].Value);
             Assert.Null(dict.Keys["none"]);
+            Assert.Equal("<key>operate</key>", dict.ChildNodes[0].FullXML);
+            Assert.Equal("", dict.ChildNodes[3].FullXML);             // <true/> has no closing tag
+
+            File.WriteAllText(file, text.Substring(0, text.LastIndexOf('>')));  // cut inside the last tag
+            Assert.Equal("Cofirm", new plistDocument(file).DocumentElement.ChildNodes[0].ChildNodes[0].Keys["operate"].Value);
         }
 
         [Fact]
