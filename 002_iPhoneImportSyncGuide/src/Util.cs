@@ -90,9 +90,10 @@ namespace iPhoneImportSyncGuide
             try
             {
                 DataContractSerializer serializer = new DataContractSerializer(typeof(T));
-                Stream serializationStream = new FileStream(file, FileMode.Create, FileAccess.Write, FileShare.None);
-                serializer.WriteObject(serializationStream, tObj);
-                serializationStream.Close();
+                using (Stream serializationStream = new FileStream(file, FileMode.Create, FileAccess.Write, FileShare.None))
+                {
+                    serializer.WriteObject(serializationStream, tObj);
+                }
                 return true;
             }
             catch
