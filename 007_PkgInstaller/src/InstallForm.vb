@@ -111,17 +111,18 @@ Public Class InstallForm
             m_Register = Registry.ClassesRoot.CreateSubKey("PxlPackage File\shell\view")
             m_Register.SetValue("", Language.GetString("Install.Label.CheckMessage"))
             m_Register = Registry.ClassesRoot.CreateSubKey("PxlPackage File\shell\view\command")
-            ' %1 is the file the shell passes in. The verb word here must be one of the values
-            ' iPhone_Connect compares argument 0 with.
-            m_Register.SetValue("", m_AppPath & " /view %1")
+            ' %1 is the file the shell passes in, quoted so that a path with spaces stays one
+            ' argument. The verb word here must be one of the values iPhone_Connect compares
+            ' argument 0 with.
+            m_Register.SetValue("", m_AppPath & " /view ""%1""")
             m_Register = Registry.ClassesRoot.CreateSubKey("PxlPackage File\shell\install")
             m_Register.SetValue("", Language.GetString("Common.Label.Instal"))
             m_Register = Registry.ClassesRoot.CreateSubKey("PxlPackage File\shell\install\command")
-            m_Register.SetValue("", m_AppPath & " /install %1")
+            m_Register.SetValue("", m_AppPath & " /install ""%1""")
             m_Register = Registry.ClassesRoot.CreateSubKey("PxlPackage File\shell\uninstall")
             m_Register.SetValue("", Language.GetString("Common.Label.UnInstal"))
             m_Register = Registry.ClassesRoot.CreateSubKey("PxlPackage File\shell\uninstall\command")
-            m_Register.SetValue("", m_AppPath & " /uninstall %1")
+            m_Register.SetValue("", m_AppPath & " /uninstall ""%1""")
 
             m_Register = Registry.ClassesRoot.CreateSubKey("PxlPackage File\DefaultIcon")
             ' ",0" selects the first icon embedded in the executable.
@@ -139,11 +140,11 @@ Public Class InstallForm
             m_Register = Registry.ClassesRoot.CreateSubKey("DebPackage File\shell\view")
             m_Register.SetValue("", Language.GetString("Install.Label.CheckMessage"))
             m_Register = Registry.ClassesRoot.CreateSubKey("DebPackage File\shell\view\command")
-            m_Register.SetValue("", m_AppPath & " /view %1")
+            m_Register.SetValue("", m_AppPath & " /view ""%1""")
             m_Register = Registry.ClassesRoot.CreateSubKey("DebPackage File\shell\install")
             m_Register.SetValue("", Language.GetString("Common.Label.Instal"))
             m_Register = Registry.ClassesRoot.CreateSubKey("DebPackage File\shell\install\command")
-            m_Register.SetValue("", m_AppPath & " /install %1")
+            m_Register.SetValue("", m_AppPath & " /install ""%1""")
 
             m_Register = Registry.ClassesRoot.CreateSubKey("DebPackage File\DefaultIcon")
             m_Register.SetValue("", m_AppPath & ",0") '图标(每个图标都有自动的序数，依次为0,1,2,3...)
@@ -378,7 +379,7 @@ Public Class InstallForm
                 ' The phone side removes the pickup file when it has finished. The loop polls
                 ' every 100 ms for up to about 90 seconds, and success means the file is gone. A
                 ' cancel requested before this point skips the pickup entirely.
-                If ndMobile.CopyToPhone(g_OutputPath & "temp.plist", m_PXL_PxlPickup) AndAlso Not Me.m_CancelInstall Then
+                If Not Me.m_CancelInstall AndAlso ndMobile.CopyToPhone(g_OutputPath & "temp.plist", m_PXL_PxlPickup) Then
                     Dim start As Double = Microsoft.VisualBasic.DateAndTime.Timer
                     Do
                         Threading.Thread.Sleep(100)
@@ -649,7 +650,7 @@ Public Class InstallForm
                     wd.Write("install" & Chr(9) & "ndapp.deb")
                 End Using
                 btnCancel.Enabled = False
-                If ndMobile.CopyToPhone(g_OutputPath & "temp.plist", m_ndDeb_Install) AndAlso Not Me.m_CancelInstall Then
+                If Not Me.m_CancelInstall AndAlso ndMobile.CopyToPhone(g_OutputPath & "temp.plist", m_ndDeb_Install) Then
                     Dim start As Double = Microsoft.VisualBasic.DateAndTime.Timer
                     Do
                         Threading.Thread.Sleep(100)

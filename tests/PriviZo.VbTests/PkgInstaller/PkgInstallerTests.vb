@@ -46,8 +46,8 @@ Namespace PkgInstallerTests
                 Assert.Equal("PxlPackage File", Registry.ClassesRoot.OpenSubKey(".pxl").GetValue(""))
                 Assert.Equal("DebPackage File", Registry.ClassesRoot.OpenSubKey(".deb").GetValue(""))
                 Assert.Equal("view", Registry.ClassesRoot.OpenSubKey("PxlPackage File\shell").GetValue(""))
-                Assert.EndsWith(" /view %1", CStr(Registry.ClassesRoot.OpenSubKey("DebPackage File\shell\view\command").GetValue("")))
-                Assert.EndsWith(" /uninstall %1", CStr(Registry.ClassesRoot.OpenSubKey("PxlPackage File\shell\uninstall\command").GetValue("")))
+                Assert.EndsWith(" /view ""%1""", CStr(Registry.ClassesRoot.OpenSubKey("DebPackage File\shell\view\command").GetValue("")))
+                Assert.EndsWith(" /uninstall ""%1""", CStr(Registry.ClassesRoot.OpenSubKey("PxlPackage File\shell\uninstall\command").GetValue("")))
             Finally
                 Answering(AddressOf m_Form.ClearRegisterPxlFile)
             End Try
@@ -110,6 +110,21 @@ Namespace PkgInstallerTests
             SetField("m_CancelInstall", True)
             Assert.False(Run("InstallPxl", MakePxl("")))
             Assert.False(File.Exists(OnPhone(AppPxl)))
+            Assert.False(File.Exists(OnPhone(PxlPickup)))
+
+            ' Cancel confirmed after the upload, while the older copy is being removed: no install request.
+            SetField("m_CancelInstall", False)
+            Directory.CreateDirectory(OnPhone("private/var/root/Media/PXL/DB"))
+            File.WriteAllText(OnPhone("private/var/root/Media/PXL/DB/" & AppId & ".plist"), "")
+            Using click As New Timer With {.Interval = 100}
+                AddHandler click.Tick, Sub()
+                                           If Not File.Exists(OnPhone(AppPxl)) Then Return
+                                           click.Stop()
+                                           Invoke(m_Form, "btnCancel_Click", Nothing, EventArgs.Empty)
+                                       End Sub
+                click.Start()
+                Assert.False(Run("InstallPxl", MakePxl(""), DialogResult.Yes, 1))
+            End Using
             Assert.False(File.Exists(OnPhone(PxlPickup)))
         End Sub
 
