@@ -512,8 +512,9 @@ Public Class InstallForm
             End Using
 
             If ndMobile.CopyToPhone(temppath, m_ndInstallerPickup) Then
-                ' This loop has no time limit. It ends only when the phone removes the drop-off
-                ' file or a call throws.
+                ' The loop ends when the phone removes the drop-off file, a call throws, or about
+                ' 30 seconds pass with no question from the phone.
+                Dim start As Double = Microsoft.VisualBasic.DateAndTime.Timer
                 Do
                     If ndMobile.Exists(m_ndInstallerMessage) Then
                         If ndMobile.DownFromPhone(m_ndInstallerMessage, temppath) Then
@@ -551,12 +552,13 @@ Public Class InstallForm
                                     MessageBox.Show(communicateContent, Language.GetString("Common.Message.Info"), MessageBoxButtons.OK, MessageBoxIcon.Information)
                                 End If
                                 ndMobile.CopyToPhone(temppath, m_ndInstallerMessage & ".done")
+                                start = Microsoft.VisualBasic.DateAndTime.Timer
                             End If
                         End If
                     End If
                     Threading.Thread.Sleep(10)
                     Application.DoEvents()
-                Loop While ndMobile.Exists(m_ndInstallerPickup)
+                Loop While ndMobile.Exists(m_ndInstallerPickup) AndAlso (Microsoft.VisualBasic.DateAndTime.Timer - start <= 30)
                 success = Not ndMobile.Exists(m_ndInstallerPickup)
             End If
 

@@ -26,9 +26,10 @@ Public Module Language
     End Function
 
     ''' <summary>
-    ''' Key must already be lowercase to match. The table only exists after GetString has run once.
+    ''' Key must already be lowercase to match. The table is loaded on first use, as in GetString.
     ''' </summary>
     Public Function Contains(ByVal Key As String) As Boolean
+        If mcolLanguage Is Nothing Then LoadLanguagePack()
         Return mcolLanguage.Contains(Key)
     End Function
 
