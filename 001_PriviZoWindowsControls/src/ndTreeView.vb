@@ -169,14 +169,21 @@ Public Class ndTreeView
     End Function
 
     ''' <summary>
-    ''' A node became checked or unchecked: keep a single checked node and report the new one.
+    ''' A node became checked or unchecked: keep a single checked node and report the new one. A
+    ''' handler that sets Cancel gets the previous node back.
     ''' </summary>
     Friend Sub OnNodeCheckedChanged(ByVal node As ndTreeNode)
         If Not node.Checked OrElse node Is m_LastSelectedNode Then Return
         Dim last As ndTreeNode = m_LastSelectedNode
         m_LastSelectedNode = node
         If last IsNot Nothing Then last.Checked = False
-        RaiseEvent SelectedIndexChanged(Me, New ndTreeView_SelectedIndexChanged_EventArgs(node))
+        Dim e As New ndTreeView_SelectedIndexChanged_EventArgs(node)
+        RaiseEvent SelectedIndexChanged(Me, e)
+        If e.Cancel Then
+            m_LastSelectedNode = last
+            node.Checked = False
+            If last IsNot Nothing Then last.Checked = True
+        End If
     End Sub
 
 End Class

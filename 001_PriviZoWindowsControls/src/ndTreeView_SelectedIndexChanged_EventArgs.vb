@@ -30,9 +30,12 @@ Public Class ndTreeView_SelectedIndexChanged_EventArgs
     End Property
 
     ''' <summary>
-    ''' Write-only here; m_cancel starts False.
+    ''' Set by a handler to keep the previous selection; m_cancel starts False.
     ''' </summary>
-    Public WriteOnly Property Cancel() As Boolean
+    Public Property Cancel() As Boolean
+        Get
+            Return m_cancel
+        End Get
         Set(ByVal value As Boolean)
             m_cancel = value
         End Set

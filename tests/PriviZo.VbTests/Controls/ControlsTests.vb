@@ -65,6 +65,13 @@ Namespace Controls
             Assert.True(memos.Checked)
             Assert.Equal({"VoiceMemos", "SpeakEasy", "VoiceMemos"}, selected)
 
+            ' A handler that cancels keeps the previous node.
+            AddHandler tree.SelectedIndexChanged, Sub(s, e) e.Cancel = e.Node Is easy
+            easy.Checked = True
+            Assert.Same(memos, tree.SelectedNode)
+            Assert.True(memos.Checked)
+            Assert.False(easy.Checked)
+
             tree.Nodes.Clear()
             Assert.Null(tree.SelectedNode)
             Assert.Equal(0, tree.Controls.Count)
