@@ -44,12 +44,12 @@ Partial Public Class CProcDataObject
         'Process the Net data object
         ProcessNetDataObject(NetObject)
 
-        ' Interface ID of the standard COM IDataObject.
-        Dim GuidIDataObject As New Guid("0000010e-0000-0000-C000-000000000046")
+        ' The standard COM IDataObject interface (IID 0000010e-0000-0000-C000-000000000046), which
+        ' the Windows Forms DataObject implements.
         If m_IsValid Then
             'To clone and save the COM data object into memory
             Try
-                m_DataObject = Marshal.GetComInterfaceForObject(NetObject, Type.GetTypeFromCLSID(GuidIDataObject, True))
+                m_DataObject = Marshal.GetComInterfaceForObject(NetObject, GetType(ComTypes.IDataObject))
             Catch ex As Exception
                 ' For an IntPtr this sets IntPtr.Zero.
                 m_DataObject = Nothing

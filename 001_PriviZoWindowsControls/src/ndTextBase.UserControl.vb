@@ -222,7 +222,7 @@ Public Class ndTextBase : Inherits System.Windows.Forms.UserControl
     ''' <summary>
     ''' The border style is only stored here; this setter triggers no repaint.
     ''' </summary>
-    <Category("Appearance"), DefaultValue(ndBorderStyle.Fixed3D)> _
+    <Category("Appearance"), DefaultValue(ndBorderStyle.FixedSingle)> _
      Property BorderStyle() As ndBorderStyle
         Get
             Return m_ndBorderStyle
@@ -304,6 +304,7 @@ Property [ReadOnly]() As Boolean
                     Else
                         Me.m_Button1.Enabled = Not Value
                         Me.m_Button2.Enabled = Not Value
+                        Me.m_Button3.Enabled = Not Value
                     End If
                     Exit Do
                 Loop

@@ -144,6 +144,26 @@ Namespace Controls10
             Assert.False(Refused(whole, ChrW(8), 2))
         End Sub
 
+        <Fact>
+        Public Sub ButtonsComeBackAfterReadOnlyAndA3DBorderIsSaved()
+            Using form As New Form()
+                Dim box As New ndTextn(), other As New TextBox With {.Top = 40}
+                form.Controls.AddRange({box, other})
+                form.Show()
+                Dim buttons = {"m_Button1", "m_Button2", "m_Button3"}.Select(Function(n) CType(GetType(ndTextBase).GetProperty(n, BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(box), Button)).ToArray()
+                Inner(box).Focus()
+                box.ReadOnly = True
+                Assert.All(buttons, Sub(b) Assert.False(b.Enabled))
+                other.Focus()
+                box.ReadOnly = False
+                Assert.All(buttons, Sub(b) Assert.True(b.Enabled))
+            End Using
+
+            Dim border As New ndTextBase()
+            border.BorderStyle = ndTextBase.ndBorderStyle.Fixed3D
+            Assert.True(ComponentModel.TypeDescriptor.GetProperties(border)("BorderStyle").ShouldSerializeValue(border))
+        End Sub
+
     End Class
 
     Public Class SmallControlTests
