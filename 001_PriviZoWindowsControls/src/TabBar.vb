@@ -243,14 +243,17 @@ Friend Class TabBar
         End Set
     End Property
 
+    Private m_blnShowClose As Boolean = True
     ''' <summary>
-    ''' No separate flag is kept; the close button's Visible is the only state.
+    ''' The flag keeps the setting, because the close button's Visible stays False until the bar
+    ''' is shown.
     ''' </summary>
     Public Property ShowCloseButton() As Boolean
         Get
-            Return m_pbClose.Visible
+            Return m_blnShowClose
         End Get
         Set(ByVal Value As Boolean)
+            m_blnShowClose = Value
             m_pbClose.Visible = Value
         End Set
     End Property

@@ -47,7 +47,7 @@ Public Class TabPanel
 #Region "属性"
     Private m_blnShowClose As Boolean = True
     ''' <summary>
-    ''' Stored only on the bar's close button.
+    ''' Stored on the bar.
     ''' </summary>
     Public Property ShowCloseButton() As Boolean
         Get
