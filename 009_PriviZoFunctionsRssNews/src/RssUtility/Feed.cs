@@ -605,12 +605,13 @@ namespace PriviZo.Functions.RssNews.RssUtility
             string baseAddress = channel.Link.Substring(0, channel.Link.LastIndexOf('/'));
 
             string l = relativePath.Substring(relativePath.ToLower().IndexOf("src="));
-            int start = l.IndexOf('"');
-            int end = l.LastIndexOf('"');
+            // The src value ends at its own closing quote, double or single.
+            int start = l.IndexOfAny(new char[] { '"', '\'' });
+            int end = l.IndexOf(l[start], start + 1);
             int count = end - start - 1;
             l = l.Substring(start + 1, count);
 
-            return baseAddress + l;
+            return baseAddress + "/" + l.TrimStart('/');
         }
 
         private string loadImages(string content, string dateString, string channelPath, string siteName, string channelName, Channel channel)
@@ -640,7 +641,8 @@ namespace PriviZo.Functions.RssNews.RssUtility
                             localDirectoryInfo.Create();
                         }
 
-                        string fileName = imageUrl.Substring(imageUrl.LastIndexOf('/') + 1);
+                        // A legal name, so the temp copy stays inside the temp folder.
+                        string fileName = Common.GetLegalWinName(imageUrl.Substring(imageUrl.LastIndexOf('/') + 1));
 
                         if (fileName.Length > 100)
                         {

@@ -180,6 +180,20 @@ namespace PriviZo.Tests.RssNews
         }
 
         [Fact]
+        public void FeedImagesKeptInTempAndRelativeSrcLoaded()
+        {
+            // A backslashed URL name stays in the temp folder; relative src, double or single quoted, joins the feed's folder.
+            File.Copy(Data + "/feeds/i.png", Data + "/up.png");
+            File.Delete(Path.GetTempPath() + "up.png");
+            string page = (string)typeof(Feed).GetMethod("loadImages", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(new Feed(), new object[] {
+                "<img src=\"http://news.example/feeds/..\\up.png\" alt=\"u\"><img src=\"i.png\" alt=\"r\"><img src='i.png'>",
+                "(d)", Root + "/local/", "S", "C", new Channel("C", FeedUrl) });
+            Assert.False(File.Exists(Path.GetTempPath() + "up.png"));
+            Assert.Equal(3, System.Text.RegularExpressions.Regex.Matches(page, "NdImages/").Count);
+            Assert.Contains("NdImages/i(d).jpg", page);
+        }
+
+        [Fact]
         public void Job3_CheckUpdatePutsNewsOnPhone()
         {
             Settings(2, true);
