@@ -47,7 +47,7 @@ namespace PriviZo.Functions.RssNews
 
         /// <summary>
         /// Guards Download against starting a second run. Every exit of feed_ReadFinish clears it,
-        /// and so does rssFile_DeleteFinish.
+        /// and so do rssFile_DeleteFinish and a Download that fails once it is set.
         /// </summary>
         public static bool isLoading = false;
         public static bool isLoadImage = true;
@@ -296,6 +296,7 @@ namespace PriviZo.Functions.RssNews
             }
             catch
             {
+                isLoading = false;
             }
         }
 
@@ -502,7 +503,10 @@ namespace PriviZo.Functions.RssNews
                 {
                     rssFile.oldDays = int.Parse(rssSettingUtility.DeleteDays.ToString());
                 }
+                // rssFile is kept between runs, so each handler is removed before it is added.
+                rssFile.UploadProgress -= new RssFileManage.UploadProgressHandler(rssFile_UploadProgress);
                 rssFile.UploadProgress += new RssFileManage.UploadProgressHandler(rssFile_UploadProgress);
+                rssFile.UploadFinish -= new RssFileManage.UploadFinishHandler(rssFile_UploadFinish);
                 rssFile.UploadFinish += new RssFileManage.UploadFinishHandler(rssFile_UploadFinish);
                 // Arms rssFile_UploadProgress so that it creates its tip on the first callback.
                 isUploadProgressFirst = true;
@@ -516,7 +520,9 @@ namespace PriviZo.Functions.RssNews
                         rssFile = new RssFileManage();
                     }
                     rssFile.oldDays = int.Parse(rssSettingUtility.DeleteDays.ToString());
+                    rssFile.DeleteProgress -= new RssFileManage.DeleteProgressHandler(rssFile_DeleteProgress);
                     rssFile.DeleteProgress += new RssFileManage.DeleteProgressHandler(rssFile_DeleteProgress);
+                    rssFile.DeleteFinish -= new RssFileManage.DeleteFinishHandler(rssFile_DeleteFinish);
                     rssFile.DeleteFinish += new RssFileManage.DeleteFinishHandler(rssFile_DeleteFinish);
                     isDeleteProgressFirst = true;
                     rssFile.DeleteOldNew();

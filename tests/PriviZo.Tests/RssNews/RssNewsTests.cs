@@ -300,5 +300,14 @@ namespace PriviZo.Tests.RssNews
             Directory.CreateDirectory(Path.Combine(Phone, News + "rss.db"));
             Assert.False(db.Reload());
         }
+
+        [Fact]
+        public void FailedDownloadStartLeavesNoRunBlocked()
+        {
+            // A channel list line whose ID is not a number fails the site load after the busy flag is set.
+            File.WriteAllText(Folder.TempFolder + "channels.ini", "[S1]\r\nx=`A`x`http://a\r\n");
+            StaticCheckClass.Download();
+            Assert.False(StaticCheckClass.isLoading);
+        }
     }
 }
