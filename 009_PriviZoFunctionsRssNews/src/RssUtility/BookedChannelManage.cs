@@ -67,7 +67,8 @@ namespace PriviZo.Functions.RssNews.RssUtility
                 bool isFirst = true;
                 for (int i = 0; i < _xmlStrList.Length; i++)
                 {
-                    if (_xmlStrList[i].Trim() == string.Empty)
+                    // A blank last line still goes on to the final add below.
+                    if (_xmlStrList[i].Trim() == string.Empty && i + 1 < _xmlStrList.Length)
                         continue;
 
                     if (_xmlStrList[i].Trim().StartsWith("[") && _xmlStrList[i].Trim().EndsWith("]"))

@@ -84,7 +84,8 @@ namespace PriviZo.Functions.RssNews.RssUtility
         {
             // Closes the connection, deletes the local copy, then either downloads the phone
             // database or creates a new one. It returns false when the phone is missing or
-            // disconnected, when the phone database cannot be downloaded, or when an exception occurs.
+            // disconnected, when the phone database cannot be downloaded or the new one created, or
+            // when an exception occurs.
             bool bRet = false;
             try
             {
@@ -114,7 +115,10 @@ namespace PriviZo.Functions.RssNews.RssUtility
                         // When a new database is made, db.ini on the phone is removed too.
                         // UploadDb removes it as well.
                         iphone.DeleteFile(iniFileOnPhone);
-                        bRet = CreateRssDB(mstrRssTempDB);
+                        if (!CreateRssDB(mstrRssTempDB))
+                        {
+                            return false;
+                        }
                     }
 
                     if (rssConn != null)
@@ -417,6 +421,10 @@ namespace PriviZo.Functions.RssNews.RssUtility
             catch
             {
                 bRet = false;
+            }
+            finally
+            {
+                CloseConnect();
             }
             return bRet;
         }

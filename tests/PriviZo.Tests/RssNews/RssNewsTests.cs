@@ -165,7 +165,7 @@ namespace PriviZo.Tests.RssNews
         [Fact]
         public void IniChannelLists()
         {
-            File.WriteAllText(Folder.TempFolder + "channels.ini", "[S1]\r\n1=`A`x`http://a\r\nbad`line\r\n[S2]\r\n2=`B`x`http://b\r\n");
+            File.WriteAllText(Folder.TempFolder + "channels.ini", "[S1]\r\n1=`A`x`http://a\r\nbad`line\r\n[S2]\r\n2=`B`x`http://b\r\n \r\n");
             Directory.CreateDirectory(Path.Combine(Phone, Prefs));
             File.WriteAllText(Path.Combine(Phone, Prefs + "RssSource.plist"), "[S2]\r\nB=True`2026-01-02 03:04:05\r\n");
             File.WriteAllText(Path.Combine(Phone, Prefs + "UserDefineChannel.plist"), "[U]\r\nC=http://c\r\nD=\r\n");
