@@ -403,7 +403,7 @@ namespace PriviZo.Functions.RssNews
             // the last saved subscriptions.
             if (isNeedSave)
             {
-                DialogResult result = MessageBox.Show(ndResource.Language.GetString("RssNews.Message.IsSaveAndUpdate"), ndResource.Language.GetString("Common.Message.Info"), MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button3);
+                DialogResult result = MessageBox.Show(ndResource.Language.GetString("RssNews.Message.IsSaveAndUpdate"), ndResource.Language.GetString("Common.Message.Info"), MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1);
                 if (result == DialogResult.Yes)
                 {
                     bcManage.saveSite(sites);
@@ -443,6 +443,7 @@ namespace PriviZo.Functions.RssNews
                 if (DialogResult.OK == addMeChannel.ShowDialog())
                 {
                     loadlvChannel(currentChannels, true);
+                    isNeedSave = true;
                 }
             }
         }
@@ -577,12 +578,12 @@ namespace PriviZo.Functions.RssNews
         public void RefreshDataTime()
         {
             // Only LastModified is copied from the freshly loaded data, so check states the user
-            // has not saved yet stay as they are. This relies on the stored sites having the same
-            // order and channel counts as the ones in memory.
+            // has not saved yet stay as they are. Sites and channels are matched by position, and
+            // those beyond the stored ones keep their time.
             Sites sites2 = bcManage.loadSite();
-            for (int i = 0; i < sites.Count; i++)
+            for (int i = 0; i < sites.Count && i < sites2.Count; i++)
             {
-                for (int j = 0; j < sites[i].Count; j++)
+                for (int j = 0; j < sites[i].Count && j < sites2[i].Count; j++)
                 {
                     sites[i][j].LastModified = sites2[i][j].LastModified;
                 }
