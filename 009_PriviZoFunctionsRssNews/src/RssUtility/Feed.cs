@@ -320,7 +320,11 @@ namespace PriviZo.Functions.RssNews.RssUtility
 
 
                         channel.Items.Add(item);
-                        saveFile(item.PubDate, item.Link, channel, item.Title, result, siteName, channel.Title, isSystemDefine);
+                        // A news whose file could not be written is neither counted nor stored.
+                        if (!saveFile(item.PubDate, item.Link, channel, item.Title, result, siteName, channel.Title, isSystemDefine))
+                        {
+                            continue;
+                        }
                         
                         isUpdateDate = true;
 
@@ -524,10 +528,10 @@ namespace PriviZo.Functions.RssNews.RssUtility
         private string handleHtml(string strPage)
         {
             //去掉脚本内容
-            Regex r = new Regex("<script[\\s\\S]+</script *>", RegexOptions.IgnoreCase | RegexOptions.Multiline);
+            Regex r = new Regex("<script[\\s\\S]+?</script *>", RegexOptions.IgnoreCase | RegexOptions.Multiline);
             strPage = r.Replace(strPage, "");
             //去掉样式标签
-            r = new Regex("<style[\\s\\S]+</style *>", RegexOptions.IgnoreCase | RegexOptions.Multiline);
+            r = new Regex("<style[\\s\\S]+?</style *>", RegexOptions.IgnoreCase | RegexOptions.Multiline);
             strPage = r.Replace(strPage, "");
             //去掉样式标签
             r = new Regex("style\\s*=\\s*\"[^\\s///>\"]*", RegexOptions.IgnoreCase | RegexOptions.Multiline);
@@ -538,7 +542,7 @@ namespace PriviZo.Functions.RssNews.RssUtility
             }
             else
             {
-                r = new Regex("<[i|I].+?>", RegexOptions.IgnoreCase | RegexOptions.Multiline);
+                r = new Regex("<[i|I][^>]*>", RegexOptions.IgnoreCase | RegexOptions.Multiline);
                 strPage = r.Replace(strPage, "");
             }
 
@@ -737,10 +741,8 @@ namespace PriviZo.Functions.RssNews.RssUtility
                     using (StreamReader sr = new StreamReader(tempFilePath, Common.CheckEncoding(tempFilePath)))
                     {
                         string line = string.Empty;
-                        line = sr.ReadLine();
-                        while (line != null)
+                        while ((line = sr.ReadLine()) != null)
                         {
-                            line = sr.ReadLine();
                             string[] parts = line.Split(new char[] { '`' }, StringSplitOptions.RemoveEmptyEntries);
 
                             if (parts == null || parts.Length != 5)
