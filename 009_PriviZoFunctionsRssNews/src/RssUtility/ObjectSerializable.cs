@@ -14,15 +14,20 @@ namespace PriviZo.Functions.RssNews.RssUtility
                 try
                 {
                     XmlSerializer serializer = new XmlSerializer(typeof(NewsInfoCollection));
-                    System.IO.Stream stream = new System.IO.FileStream(tempPath, System.IO.FileMode.Open, System.IO.FileAccess.Read);
+                    using (System.IO.Stream stream = new System.IO.FileStream(tempPath, System.IO.FileMode.Open, System.IO.FileAccess.Read))
+                    {
+                        NewsInfoCollection t = (NewsInfoCollection)serializer.Deserialize(stream);
 
-                    NewsInfoCollection t = (NewsInfoCollection)serializer.Deserialize(stream);
-
-                    return t;
+                        return t;
+                    }
                 }
                 catch
                 {
                     return null;
+                }
+                finally
+                {
+                    System.IO.File.Delete(tempPath);
                 }
             }
             else
@@ -36,10 +41,12 @@ namespace PriviZo.Functions.RssNews.RssUtility
             try
             {
                 XmlSerializer serializer = new XmlSerializer(typeof(NewsInfoCollection));
-                System.IO.StreamWriter fs = new System.IO.StreamWriter(saveFilePath, false, Encoding.UTF8);
-                serializer.Serialize(fs, newsinfos);
-                fs.Flush();
-                fs.Close();
+                using (System.IO.StreamWriter fs = new System.IO.StreamWriter(saveFilePath, false, Encoding.UTF8))
+                {
+                    serializer.Serialize(fs, newsinfos);
+                    fs.Flush();
+                    fs.Close();
+                }
 
                 return true;
             }

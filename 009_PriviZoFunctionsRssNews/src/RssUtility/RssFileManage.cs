@@ -322,12 +322,17 @@ namespace PriviZo.Functions.RssNews.RssUtility
                                 if (!StaticCheckClass.ndMobile.Exists(serverNewsPath + serverFileName))
                                 {
                                     // Summary line drops the "(date)" suffix; a name without '('
-                                    // throws here, and the catch below skips that file.
-                                    newsArticle += "        " + fileInfo.Name.Remove(fileInfo.Name.LastIndexOf('(')) + "\r\n";
+                                    // throws here, and the catch below skips that file. The line is
+                                    // added only once the article is on the phone.
+                                    string article = "        " + fileInfo.Name.Remove(fileInfo.Name.LastIndexOf('(')) + "\r\n";
                                     // Rewrites image paths in the local file before it is copied,
                                     // so the phone receives the corrected copy.
                                     ChangeNewsImagePath(fileInfo.FullName);//修改图片地址
-                                    StaticCheckClass.ndMobile.CopyToPhone(fileInfo.FullName, serverNewsPath + serverFileName);
+                                    if (!StaticCheckClass.ndMobile.CopyToPhone(fileInfo.FullName, serverNewsPath + serverFileName))
+                                    {
+                                        continue;
+                                    }
+                                    newsArticle += article;
 
                                     #region Chown
                                     chownStr += serverNewsPath + serverFileName + '\t' + "501\r\n";
@@ -513,9 +518,7 @@ namespace PriviZo.Functions.RssNews.RssUtility
         /// <returns></returns>
         public bool DownloadIni()
         {
-            // IsConnected is read before the null check, so a null ndMobile throws here instead of
-            // returning false.
-            if (StaticCheckClass.ndMobile.IsConnected)
+            if (StaticCheckClass.ndMobile != null && StaticCheckClass.ndMobile.IsConnected)
             {
                 if (StaticCheckClass.ndMobile == null)
                 {
@@ -566,7 +569,7 @@ namespace PriviZo.Functions.RssNews.RssUtility
         /// <returns></returns>
         public bool DownloadUserDefineChannel()
         {
-            if (StaticCheckClass.ndMobile.IsConnected)
+            if (StaticCheckClass.ndMobile != null && StaticCheckClass.ndMobile.IsConnected)
             {
                 if (StaticCheckClass.ndMobile == null)
                 {

@@ -325,7 +325,7 @@ namespace PriviZo.Functions.RssNews.RssUtility
 			bool returnValue = rfm.UploadIni();
 			if (!returnValue)
 			{
-				rfm.UploadIni();
+				returnValue = rfm.UploadIni();
 			}
 			return returnValue;
 		}
