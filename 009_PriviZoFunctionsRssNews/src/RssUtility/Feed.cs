@@ -260,16 +260,17 @@ namespace PriviZo.Functions.RssNews.RssUtility
                         singleNewsName = string.Empty;
                         singleNewsSize = 0;
                         Item item = new Item();
-                        item.Title = nd.SelectSingleNode("title").InnerText.Replace("'", "''");
+                        // Texts are kept as the feed gives them; InsertRss escapes them for SQL.
+                        item.Title = nd.SelectSingleNode("title").InnerText;
                         if (item.Title.Length > 50)
                         {
                             item.Title = item.Title.Substring(0, 50);
                         }
 
-                        item.Link = nd.SelectSingleNode("link").InnerText.Replace("'", "''");
+                        item.Link = nd.SelectSingleNode("link").InnerText;
                         try
                         {
-                            item.Description = nd.SelectSingleNode("description").InnerText.Replace("'", "''");
+                            item.Description = nd.SelectSingleNode("description").InnerText;
                         }
                         catch (Exception)
                         {

@@ -37,7 +37,7 @@ namespace PriviZo.Tests.RssNews
             new System.Drawing.Bitmap(4, 4).Save(Data + "/channels/Site A/7_Alpha/NdImages/p.png", System.Drawing.Imaging.ImageFormat.Png);
             string r = DateTime.Now.ToString("R"), old = DateTime.Now.AddDays(-30).ToString("R");
             Write(Data + "/feeds/f.xml", "<rss version=\"2.0\"><channel><title>F</title>"
-                + Item("Fresh", r, "&lt;p&gt;Fresh news&lt;/p&gt;&lt;img src=\"http://news.example/feeds/i.png\" alt=\"i\"&gt;")
+                + Item("Fresh", r, "&lt;p&gt;Fresh news&lt;/p&gt;&lt;img src='i.png' alt='i'&gt;")
                 + Item("Old", old, "Old news") + Item("Empty", r, "") + "</channel></rss>");
             File.Copy(Data + "/channels/Site A/7_Alpha/NdImages/p.png", Data + "/feeds/i.png");
             Write(Root + "/lang.txt", "RssNews.Tip.ComeOut={0} updated, {1} timed out, {2} unchanged\nRssLatestNews.Channel=Channel:");
