@@ -1193,7 +1193,8 @@ namespace PriviZo.Functions.Record
                         {
                             // File.Move fails when the target exists. An older file the user
                             // agreed to overwrite is therefore deleted just before the rename.
-                            // Errors in this step are swallowed.
+                            // When this step fails, the ".temp" file joins the skipped ones
+                            // below, so it is deleted and the file is not counted.
                             if (File.Exists(saveFilePathList[i]))
                             {
                                 File.Delete(saveFilePathList[i]);
@@ -1201,13 +1202,16 @@ namespace PriviZo.Functions.Record
                             File.Move(tempFilePath, saveFilePathList[i]);
 
                         }
-                        catch { }
+                        catch
+                        {
+                            downProcessForm.HtSkipFiles[tempFilePath] = string.Empty;
+                        }
                     }
                 }
             }
 
             // HtSkipFiles holds the ".temp" paths of files skipped or cancelled in the progress
-            // form. Their partial files are deleted best-effort.
+            // form, or whose rename failed above. Their partial files are deleted best-effort.
             foreach (string temp in downProcessForm.HtSkipFiles.Keys)
             {
                 try
