@@ -1878,11 +1878,11 @@ namespace PriviZo.Functions.Record
             // of them compares as 0. Example: "512 KB" gives 512 × 1024 = 524288.
             if (size.ToLower().Contains("kb"))
             {
-                len = (long)Microsoft.VisualBasic.Conversion.Val(size) * 1024;
+                len = (long)(Microsoft.VisualBasic.Conversion.Val(size) * 1024);
             }
             else if (size.ToLower().Contains("mb"))
             {
-                len = (long)Microsoft.VisualBasic.Conversion.Val(size) * 1024 * 1024;
+                len = (long)(Microsoft.VisualBasic.Conversion.Val(size) * 1024 * 1024);
             }
             else if (size.ToLower().Contains("bytes"))
             {
@@ -1890,7 +1890,7 @@ namespace PriviZo.Functions.Record
             }
             else if (size.ToLower().Contains("gb"))
             {
-                len = (long)Microsoft.VisualBasic.Conversion.Val(size) * 1024 * 1024 * 1024;
+                len = (long)(Microsoft.VisualBasic.Conversion.Val(size) * 1024 * 1024 * 1024);
             }
             return len;
         }
