@@ -433,7 +433,7 @@ namespace PriviZo.Functions.Record
                 return;
             }
             // An exception in any step ends the whole load, so sources after the failing one are
-            // not read.
+            // not read; its message is shown.
             try
             {
                 #region Speak Easy
@@ -508,9 +508,10 @@ namespace PriviZo.Functions.Record
                     ndLeftTree.Nodes["SpeakEasy"].Checked = true;
                 }
             }
-            catch
+            catch (Exception ex)
             {
                 Debug.WriteLine("LoadPhoneData");
+                MessageBox.Show(ex.Message, ndResource.Language.GetString("Common.Message.Info"), MessageBoxButtons.OK, MessageBoxIcon.Warning);
             }
         }
 
