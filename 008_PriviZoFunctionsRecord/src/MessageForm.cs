@@ -69,7 +69,9 @@ namespace PriviZo.Functions.Record
             // The ref argument is overwritten with the checkbox state whether the user answered
             // Yes or No.
             doNotBorther = mf.doNotBorther;
-            return mf.DialogResult;
+            DialogResult result = mf.DialogResult;
+            mf.Dispose();
+            return result;
         }
 
 
