@@ -75,7 +75,8 @@ namespace PriviZo.SDK.NetServices
                 {
                     // Fallback: silently registers FtpObject.dll from the application folder with
                     // regsvr32. The process is not waited on, so this call does not report the
-                    // outcome, and a later call may succeed once registration completes.
+                    // outcome, and a later call may succeed once registration completes; the
+                    // Process object is released once it has started.
                     String exePath = AppDomain.CurrentDomain.BaseDirectory + "FtpObject.dll";
                     if (File.Exists(exePath))
                     {
@@ -87,12 +88,13 @@ namespace PriviZo.SDK.NetServices
                         p.StartInfo.RedirectStandardOutput = true;
                         p.StartInfo.RedirectStandardError = true;
                         p.Start();
+                        p.Dispose();
                     }
                     return false;
                 }
                 catch
                 {
-                    return true;
+                    return false;
                 }
             }
         }
