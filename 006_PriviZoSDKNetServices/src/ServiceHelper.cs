@@ -477,7 +477,7 @@ namespace PriviZo.SDK.NetServices
             {
                 if (this.SourceService != null)
                 {
-                    this.SourceService.InviteStatic(num, key);
+                    return this.SourceService.InviteStatic(num, key);
 
                 }
                 return -1;

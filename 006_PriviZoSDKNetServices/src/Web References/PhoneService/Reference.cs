@@ -137,10 +137,11 @@ namespace PriviZo.SDK.NetServices.PhoneService {
         
         /// <remarks/>
         [System.Web.Services.Protocols.SoapDocumentMethodAttribute(Ns + "InviteStatic", RequestNamespace=Ns, ResponseNamespace=Ns, Use=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle=System.Web.Services.Protocols.SoapParameterStyle.Wrapped)]
-        public void InviteStatic(int num, string key) {
-            this.Invoke("InviteStatic", new object[] {
+        public int InviteStatic(int num, string key) {
+            object[] results = this.Invoke("InviteStatic", new object[] {
                         num,
                         key});
+            return ((int)(results[0]));
         }
         
         /// <remarks/>
