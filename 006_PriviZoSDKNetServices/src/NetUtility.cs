@@ -271,13 +271,15 @@ namespace PriviZo.SDK.NetServices
         /// </summary> 
         public static bool UnZip(string sourceFile, string disPath)
         {
+            ZipInputStream s = null;
+            FileStream streamWriter = null;
             try
             {
                 // Every entry path goes through GetEntryPath, which throws for paths that resolve
                 // outside disPath. That makes UnZip return false, and files extracted before it
                 // stay on disk.
                 Directory.CreateDirectory(disPath);
-                ZipInputStream s = new ZipInputStream(File.OpenRead(sourceFile));
+                s = new ZipInputStream(File.OpenRead(sourceFile));
                 ZipEntry theEntry;
                 while ((theEntry = s.GetNextEntry()) != null)
                 {
@@ -299,7 +301,7 @@ namespace PriviZo.SDK.NetServices
                         // created.
                         if (directoryName != String.Empty)
                         {
-                            FileStream streamWriter = File.Create(GetEntryPath(disPath, theEntry.Name));
+                            streamWriter = File.Create(GetEntryPath(disPath, theEntry.Name));
 
                             int size = 2048;
                             byte[] data = new byte[2048];
@@ -324,6 +326,16 @@ namespace PriviZo.SDK.NetServices
             }
             catch
             {
+                // A failure part way closes the output file and the archive, so neither stays
+                // locked.
+                if (streamWriter != null)
+                {
+                    streamWriter.Close();
+                }
+                if (s != null)
+                {
+                    s.Close();
+                }
                 return false;
             }
         }
