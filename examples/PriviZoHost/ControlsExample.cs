@@ -6,7 +6,7 @@ using PriviZo.Windows.Controls;
 namespace PriviZoHost
 {
     /// <summary>
-    /// The `controls` verb: the 001 controls as the Record and RssNews windows use them. The tree
+    /// The `controls` verb: the PriviZo.Windows.Controls controls as the Record and RssNews windows use them. The tree
     /// selects one node at a time; the tool buttons add a node (1), remove the selected one (2) and
     /// show or hide the info panel with its progress bar (4); "Step" moves the bar. Each event is
     /// written to the console.

@@ -7,7 +7,7 @@ using PriviZo.Windows.Controls;
 namespace PriviZoHost
 {
     /// <summary>
-    /// The `morecontrols` verb: the rest of the 001 library in one window, a TabPanel with three
+    /// The `morecontrols` verb: the rest of the PriviZo.Windows.Controls library in one window, a TabPanel with three
     /// pages: a search box (its timed event) and two numeric boxes; picture tiles and tab
     /// selectors; ExpTree over a folder (PriviZoHost morecontrols [folder], default the home
     /// folder). "New page" adds a page, the bar's cross closes the selected one. Each event is

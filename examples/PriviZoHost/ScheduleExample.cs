@@ -6,7 +6,7 @@ using PriviZo.Functions.Calendar;
 namespace PriviZoHost
 {
     /// <summary>
-    /// The `schedule` verb: the 005 schedule view over three days with a few items. Drag over empty
+    /// The `schedule` verb: the Calendar schedule view over three days with a few items. Drag over empty
     /// cells to select and create, drag an item to move it, its top or bottom edge to resize it,
     /// Delete to remove it; each event is written to the console.
     /// </summary>

@@ -4,7 +4,7 @@ using iPhoneImportSyncGuide;
 namespace PriviZoHost
 {
     /// <summary>
-    /// The `sync` verb: the 002 import guide's eight items copy and read the phone's databases and
+    /// The `sync` verb: the import guide's eight items copy and read the phone's databases and
     /// plists into a work folder, printing the progress lines.
     /// PriviZoHost sync FROM TO (FROM: a folder holding the phone's /var/mobile; TO: the work folder)
     /// </summary>
