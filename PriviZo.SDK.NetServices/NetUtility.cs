@@ -289,17 +289,17 @@ namespace PriviZo.SDK.NetServices
                     }
                     else
                     {
-                        // Despite its name, directoryName holds the file-name part. For example,
+                        // The file-name part is cut off the entry name. For example,
                         // "docs/a.txt" gives "a.txt", leaving "docs/" as the folder to create.
-                        string directoryName = Path.GetFileName(theEntry.Name);
-                        string pathToCreate = theEntry.Name.Substring(0, theEntry.Name.Length - directoryName.Length);
+                        string fileName = Path.GetFileName(theEntry.Name);
+                        string pathToCreate = theEntry.Name.Substring(0, theEntry.Name.Length - fileName.Length);
                         if (pathToCreate != "" && !Directory.Exists(GetEntryPath(disPath, pathToCreate)))
                         {
                             Directory.CreateDirectory(GetEntryPath(disPath, pathToCreate));
                         }
                         // Entries ending in a separator have no file name, so only their folder is
                         // created.
-                        if (directoryName != String.Empty)
+                        if (fileName != String.Empty)
                         {
                             streamWriter = File.Create(GetEntryPath(disPath, theEntry.Name));
 
