@@ -156,8 +156,8 @@ namespace PriviZo.SDK.NetServices
             // Encoding.Default is the machine's ANSI code page, so for non-ASCII input the hash
             // depends on the system locale. MD5 below always uses GB2312 instead.
             MD5 md5 = new MD5CryptoServiceProvider();
-            byte[] UTF8Bytes = Encoding.Default.GetBytes(strpwd);
-            byte[] bytes = md5.ComputeHash(UTF8Bytes);
+            byte[] pwdBytes = Encoding.Default.GetBytes(strpwd);
+            byte[] bytes = md5.ComputeHash(pwdBytes);
             String result = null;
             for (int i = 0; i < bytes.Length; i++)
             {
@@ -205,9 +205,9 @@ namespace PriviZo.SDK.NetServices
 
                 byte[] bytes = Encoding.UTF8.GetBytes(content);
                 MemoryStream stream = new MemoryStream();
-                CryptoStream stream2 = new CryptoStream(stream, provider.CreateEncryptor(sKey, sIV), CryptoStreamMode.Write);
-                stream2.Write(bytes, 0, bytes.Length);
-                stream2.FlushFinalBlock();
+                CryptoStream cryptoStream = new CryptoStream(stream, provider.CreateEncryptor(sKey, sIV), CryptoStreamMode.Write);
+                cryptoStream.Write(bytes, 0, bytes.Length);
+                cryptoStream.FlushFinalBlock();
                 // Output is Base64. Any failure returns "".
                 return Convert.ToBase64String(stream.ToArray());
             }
@@ -234,9 +234,9 @@ namespace PriviZo.SDK.NetServices
                 // rather than an exception.
                 inputByteArray = Convert.FromBase64String(content);
                 MemoryStream stream = new MemoryStream();
-                CryptoStream stream2 = new CryptoStream(stream, provider.CreateDecryptor(sKey, sIV), CryptoStreamMode.Write);
-                stream2.Write(inputByteArray, 0, inputByteArray.Length);
-                stream2.FlushFinalBlock();
+                CryptoStream cryptoStream = new CryptoStream(stream, provider.CreateDecryptor(sKey, sIV), CryptoStreamMode.Write);
+                cryptoStream.Write(inputByteArray, 0, inputByteArray.Length);
+                cryptoStream.FlushFinalBlock();
                 Encoding encoding = Encoding.UTF8;
                 return encoding.GetString(stream.ToArray());
             }
@@ -390,8 +390,8 @@ namespace PriviZo.SDK.NetServices
                 // Each attempt runs on a new thread so the caller is not blocked by the request or
                 // the wait. These are foreground threads, so a pending retry keeps the process
                 // alive.
-                System.Threading.Thread thGetEmail = new System.Threading.Thread(SendSMSSuccessWeb);
-                thGetEmail.Start(paraLsit);
+                System.Threading.Thread thSendSMS = new System.Threading.Thread(SendSMSSuccessWeb);
+                thSendSMS.Start(paraLsit);
             }
 
         }
@@ -433,7 +433,7 @@ namespace PriviZo.SDK.NetServices
         }
         private static bool RequestToWeb(string strPostUrl, out string returnstring)
         {
-            bool ok1 = false;
+            bool isOk = false;
             returnstring = string.Empty;
 
             try
@@ -449,7 +449,7 @@ namespace PriviZo.SDK.NetServices
                     using (StreamReader reader = new StreamReader(restResponse.GetResponseStream(), Encoding.UTF8))
                     {
                         returnstring = reader.ReadToEnd();
-                        ok1 = true;
+                        isOk = true;
                     }
                 }
             }
@@ -458,7 +458,7 @@ namespace PriviZo.SDK.NetServices
 
             }
 
-            return ok1;
+            return isOk;
         }
     }
 }
