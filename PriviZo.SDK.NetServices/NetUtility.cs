@@ -184,8 +184,7 @@ namespace PriviZo.SDK.NetServices
             {
                 retsb.Append(result[i].ToString("x").PadLeft(2, '0'));
             }
-            string retString = retsb.ToString();
-            return retString;
+            return retsb.ToString();
         }
 
         /// <summary>
@@ -237,8 +236,7 @@ namespace PriviZo.SDK.NetServices
                 CryptoStream cryptoStream = new CryptoStream(stream, provider.CreateDecryptor(sKey, sIV), CryptoStreamMode.Write);
                 cryptoStream.Write(inputByteArray, 0, inputByteArray.Length);
                 cryptoStream.FlushFinalBlock();
-                Encoding encoding = Encoding.UTF8;
-                return encoding.GetString(stream.ToArray());
+                return Encoding.UTF8.GetString(stream.ToArray());
             }
             catch
             {
