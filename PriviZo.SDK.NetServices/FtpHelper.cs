@@ -77,12 +77,12 @@ namespace PriviZo.SDK.NetServices
                     // regsvr32. The process is not waited on, so this call does not report the
                     // outcome, and a later call may succeed once registration completes; the
                     // Process object is released once it has started.
-                    String exePath = AppDomain.CurrentDomain.BaseDirectory + "FtpObject.dll";
-                    if (File.Exists(exePath))
+                    String dllPath = AppDomain.CurrentDomain.BaseDirectory + "FtpObject.dll";
+                    if (File.Exists(dllPath))
                     {
                         Process p = new Process();
                         p.StartInfo.FileName = "regsvr32";
-                        p.StartInfo.Arguments = string.Format("/s {0}", exePath);
+                        p.StartInfo.Arguments = string.Format("/s {0}", dllPath);
                         p.StartInfo.UseShellExecute = false;
                         p.StartInfo.CreateNoWindow = true;
                         p.StartInfo.RedirectStandardOutput = true;
@@ -223,12 +223,12 @@ namespace PriviZo.SDK.NetServices
                     }
                     else
                     {
-                        resultCode = UploadCode.ERROR; ;
+                        resultCode = UploadCode.ERROR;
                     }
                 }
                 else
                 {
-                    resultCode = UploadCode.NOCONNECT; ;
+                    resultCode = UploadCode.NOCONNECT;
                 }
             }
             catch
