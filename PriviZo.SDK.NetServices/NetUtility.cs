@@ -156,8 +156,8 @@ namespace PriviZo.SDK.NetServices
             // Encoding.Default is the machine's ANSI code page, so for non-ASCII input the hash
             // depends on the system locale. MD5 below always uses GB2312 instead.
             MD5 md5 = new MD5CryptoServiceProvider();
-            byte[] UTF8Bytes = Encoding.Default.GetBytes(strpwd);
-            byte[] bytes = md5.ComputeHash(UTF8Bytes);
+            byte[] pwdBytes = Encoding.Default.GetBytes(strpwd);
+            byte[] bytes = md5.ComputeHash(pwdBytes);
             String result = null;
             for (int i = 0; i < bytes.Length; i++)
             {
@@ -184,8 +184,7 @@ namespace PriviZo.SDK.NetServices
             {
                 retsb.Append(result[i].ToString("x").PadLeft(2, '0'));
             }
-            string retString = retsb.ToString();
-            return retString;
+            return retsb.ToString();
         }
 
         /// <summary>
@@ -205,9 +204,9 @@ namespace PriviZo.SDK.NetServices
 
                 byte[] bytes = Encoding.UTF8.GetBytes(content);
                 MemoryStream stream = new MemoryStream();
-                CryptoStream stream2 = new CryptoStream(stream, provider.CreateEncryptor(sKey, sIV), CryptoStreamMode.Write);
-                stream2.Write(bytes, 0, bytes.Length);
-                stream2.FlushFinalBlock();
+                CryptoStream cryptoStream = new CryptoStream(stream, provider.CreateEncryptor(sKey, sIV), CryptoStreamMode.Write);
+                cryptoStream.Write(bytes, 0, bytes.Length);
+                cryptoStream.FlushFinalBlock();
                 // Output is Base64. Any failure returns "".
                 return Convert.ToBase64String(stream.ToArray());
             }
@@ -234,11 +233,10 @@ namespace PriviZo.SDK.NetServices
                 // rather than an exception.
                 inputByteArray = Convert.FromBase64String(content);
                 MemoryStream stream = new MemoryStream();
-                CryptoStream stream2 = new CryptoStream(stream, provider.CreateDecryptor(sKey, sIV), CryptoStreamMode.Write);
-                stream2.Write(inputByteArray, 0, inputByteArray.Length);
-                stream2.FlushFinalBlock();
-                Encoding encoding = Encoding.UTF8;
-                return encoding.GetString(stream.ToArray());
+                CryptoStream cryptoStream = new CryptoStream(stream, provider.CreateDecryptor(sKey, sIV), CryptoStreamMode.Write);
+                cryptoStream.Write(inputByteArray, 0, inputByteArray.Length);
+                cryptoStream.FlushFinalBlock();
+                return Encoding.UTF8.GetString(stream.ToArray());
             }
             catch
             {
@@ -289,17 +287,17 @@ namespace PriviZo.SDK.NetServices
                     }
                     else
                     {
-                        // Despite its name, directoryName holds the file-name part. For example,
+                        // The file-name part is cut off the entry name. For example,
                         // "docs/a.txt" gives "a.txt", leaving "docs/" as the folder to create.
-                        string directoryName = Path.GetFileName(theEntry.Name);
-                        string pathToCreate = theEntry.Name.Substring(0, theEntry.Name.Length - directoryName.Length);
+                        string fileName = Path.GetFileName(theEntry.Name);
+                        string pathToCreate = theEntry.Name.Substring(0, theEntry.Name.Length - fileName.Length);
                         if (pathToCreate != "" && !Directory.Exists(GetEntryPath(disPath, pathToCreate)))
                         {
                             Directory.CreateDirectory(GetEntryPath(disPath, pathToCreate));
                         }
                         // Entries ending in a separator have no file name, so only their folder is
                         // created.
-                        if (directoryName != String.Empty)
+                        if (fileName != String.Empty)
                         {
                             streamWriter = File.Create(GetEntryPath(disPath, theEntry.Name));
 
@@ -390,8 +388,8 @@ namespace PriviZo.SDK.NetServices
                 // Each attempt runs on a new thread so the caller is not blocked by the request or
                 // the wait. These are foreground threads, so a pending retry keeps the process
                 // alive.
-                System.Threading.Thread thGetEmail = new System.Threading.Thread(SendSMSSuccessWeb);
-                thGetEmail.Start(paraLsit);
+                System.Threading.Thread thSendSMS = new System.Threading.Thread(SendSMSSuccessWeb);
+                thSendSMS.Start(paraLsit);
             }
 
         }
@@ -433,7 +431,7 @@ namespace PriviZo.SDK.NetServices
         }
         private static bool RequestToWeb(string strPostUrl, out string returnstring)
         {
-            bool ok1 = false;
+            bool isOk = false;
             returnstring = string.Empty;
 
             try
@@ -449,7 +447,7 @@ namespace PriviZo.SDK.NetServices
                     using (StreamReader reader = new StreamReader(restResponse.GetResponseStream(), Encoding.UTF8))
                     {
                         returnstring = reader.ReadToEnd();
-                        ok1 = true;
+                        isOk = true;
                     }
                 }
             }
@@ -458,7 +456,7 @@ namespace PriviZo.SDK.NetServices
 
             }
 
-            return ok1;
+            return isOk;
         }
     }
 }
