@@ -450,8 +450,8 @@ namespace PriviZo.Functions.Calendar
 
             this.scrollbar = new VScrollBar();
             // SmallChange equals one half-hour row and LargeChange one hour.
-            this.scrollbar.SmallChange = 20;
-            this.scrollbar.LargeChange = 40;
+            this.scrollbar.SmallChange = halfHourHeight;
+            this.scrollbar.LargeChange = halfHourHeight * 2;
             this.scrollbar.Dock = DockStyle.Right;
             this.scrollbar.Visible = scrollbarVisiable;
             this.scrollbar.Scroll += new ScrollEventHandler(scrollbar_Scroll);
