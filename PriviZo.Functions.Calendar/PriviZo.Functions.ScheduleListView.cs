@@ -57,10 +57,10 @@ namespace PriviZo.Functions.Calendar
         Color hourColor = Color.FromArgb(101, 147, 207);
         Color hourSeperatorColor = Color.FromArgb(165, 191, 225);
         Color workingHourColor = Color.FromArgb(255, 255, 255);
-        Color selectionColor = Color.FromArgb(100, 41, 76, 122);
         /// <summary>
         /// Alpha 100 lets the grid show through the selection fill.
         /// </summary>
+        Color selectionColor = Color.FromArgb(100, 41, 76, 122);
         Color nowSeperatorColor = Color.FromArgb(240, 157, 33);
 
         bool isMouseDown = false;
