@@ -105,7 +105,7 @@ namespace PriviZo.Functions.Record
             waitForm.ShowAndSetText(String.Format(ndResource.Language.GetString("Common.Message.WaitConnect"), ndResource.Language.GetString("Record.Text")));
             Common2.WaitSeconds(1);
 
-            InitLeftThree();
+            InitLeftTree();
             //菜单项
             rightClickMenu.Items.Clear();
             rightClickMenu.Items.Add(new ToolStripMenuItem("export", null, rightClickMenu_Click, "export"));
@@ -283,7 +283,7 @@ namespace PriviZo.Functions.Record
         }
         #endregion
         #region 方法
-        private void InitLeftThree()
+        private void InitLeftTree()
         {
             ndLeftTree.ImageList = this.leftTreeImageList;
             ndLeftTree.SuspendRefreshUI = true;
