@@ -290,15 +290,15 @@ namespace PriviZo.Functions.Record
             ndLeftTree.Nodes.Clear();
             ndTreeNode parentNode = new ndTreeNode("Recorder", "Recorder", true);
 
-            ndTreeNode node1 = new ndTreeNode("VoiceMemos", "VoiceMemos");
-            node1.Tag = "VoiceMemos";
-            node1.ImageIndex = 0;
-            parentNode.ChildNodes.Add(node1);
+            ndTreeNode voiceMemosNode = new ndTreeNode("VoiceMemos", "VoiceMemos");
+            voiceMemosNode.Tag = "VoiceMemos";
+            voiceMemosNode.ImageIndex = 0;
+            parentNode.ChildNodes.Add(voiceMemosNode);
 
-            ndTreeNode node2 = new ndTreeNode("SpeakEasy", "SpeakEasy");
-            node2.Tag = "SpeakEasy";
-            node2.ImageIndex = 1;
-            parentNode.ChildNodes.Add(node2);
+            ndTreeNode speakEasyNode = new ndTreeNode("SpeakEasy", "SpeakEasy");
+            speakEasyNode.Tag = "SpeakEasy";
+            speakEasyNode.ImageIndex = 1;
+            parentNode.ChildNodes.Add(speakEasyNode);
 
             ndLeftTree.Nodes.Add(parentNode);
 
