@@ -1290,8 +1290,7 @@ namespace PriviZo.Functions.Record
                     {
                         foreach (string path in pathlist)
                         {
-                            String Currentpath = path;
-                            GetSize(Currentpath, isiPhone, ref size);
+                            GetSize(path, isiPhone, ref size);
                         }
                     }
                 }
@@ -1301,8 +1300,7 @@ namespace PriviZo.Functions.Record
                     System.Collections.Generic.Stack<String> stack = new Stack<string>();
                     foreach (string path in pathlist)
                     {
-                        String Currentpath = path;
-                        stack.Push(Currentpath);
+                        stack.Push(path);
                     }
                     String topPath = "";
 
@@ -1518,7 +1516,7 @@ namespace PriviZo.Functions.Record
                 if (conn.State != ConnectionState.Open)
                     conn.Open();
                 String sqlStr = String.Format("Delete From [{0}] where {1} in {2}", tableName,keyName, rowidsStr);
-                int result = SQLiteClass.ExecuteNoneQuery(sqlStr, conn, null, null, ref errorMessage);
+                SQLiteClass.ExecuteNoneQuery(sqlStr, conn, null, null, ref errorMessage);
                 // Success is judged by an empty error message, not by the number of rows deleted.
                 if (string.IsNullOrEmpty(errorMessage))
                     return true;
@@ -1700,8 +1698,7 @@ namespace PriviZo.Functions.Record
                                     continue;
                                 }
                                 filePhoneList.Add(speak.Path);
-                                string path = GetSavePath(speak);
-                                savefilePathList.Add(path);
+                                savefilePathList.Add(GetSavePath(speak));
                             }
                         }
                     }
@@ -1720,8 +1717,7 @@ namespace PriviZo.Functions.Record
                                     continue;
                                 }
                                 filePhoneList.Add(memos.Path);
-                                string path = GetSavePath(memos);
-                                savefilePathList.Add(path);
+                                savefilePathList.Add(GetSavePath(memos));
                             }
                         }
                     }
