@@ -44,7 +44,7 @@ namespace PriviZo.Functions.Record
 
         public static DialogResult ShowForm(string message, ref bool doNotBorther, ResourceInterface iResource)
         {
-            return ShowForm((IWin32Window)null, message, ref doNotBorther, iResource);
+            return ShowForm(null, message, ref doNotBorther, iResource);
         }
 
         /// <summary>
