@@ -105,7 +105,7 @@ namespace PriviZo.Functions.Record
             waitForm.ShowAndSetText(String.Format(ndResource.Language.GetString("Common.Message.WaitConnect"), ndResource.Language.GetString("Record.Text")));
             Common2.WaitSeconds(1);
 
-            InitLeftThree();
+            InitLeftTree();
             //菜单项
             rightClickMenu.Items.Clear();
             rightClickMenu.Items.Add(new ToolStripMenuItem("export", null, rightClickMenu_Click, "export"));
@@ -283,22 +283,22 @@ namespace PriviZo.Functions.Record
         }
         #endregion
         #region 方法
-        private void InitLeftThree()
+        private void InitLeftTree()
         {
             ndLeftTree.ImageList = this.leftTreeImageList;
             ndLeftTree.SuspendRefreshUI = true;
             ndLeftTree.Nodes.Clear();
             ndTreeNode parentNode = new ndTreeNode("Recorder", "Recorder", true);
 
-            ndTreeNode node1 = new ndTreeNode("VoiceMemos", "VoiceMemos");
-            node1.Tag = "VoiceMemos";
-            node1.ImageIndex = 0;
-            parentNode.ChildNodes.Add(node1);
+            ndTreeNode voiceMemosNode = new ndTreeNode("VoiceMemos", "VoiceMemos");
+            voiceMemosNode.Tag = "VoiceMemos";
+            voiceMemosNode.ImageIndex = 0;
+            parentNode.ChildNodes.Add(voiceMemosNode);
 
-            ndTreeNode node2 = new ndTreeNode("SpeakEasy", "SpeakEasy");
-            node2.Tag = "SpeakEasy";
-            node2.ImageIndex = 1;
-            parentNode.ChildNodes.Add(node2);
+            ndTreeNode speakEasyNode = new ndTreeNode("SpeakEasy", "SpeakEasy");
+            speakEasyNode.Tag = "SpeakEasy";
+            speakEasyNode.ImageIndex = 1;
+            parentNode.ChildNodes.Add(speakEasyNode);
 
             ndLeftTree.Nodes.Add(parentNode);
 
@@ -1290,8 +1290,7 @@ namespace PriviZo.Functions.Record
                     {
                         foreach (string path in pathlist)
                         {
-                            String Currentpath = path;
-                            GetSize(Currentpath, isiPhone, ref size);
+                            GetSize(path, isiPhone, ref size);
                         }
                     }
                 }
@@ -1301,8 +1300,7 @@ namespace PriviZo.Functions.Record
                     System.Collections.Generic.Stack<String> stack = new Stack<string>();
                     foreach (string path in pathlist)
                     {
-                        String Currentpath = path;
-                        stack.Push(Currentpath);
+                        stack.Push(path);
                     }
                     String topPath = "";
 
@@ -1518,7 +1516,7 @@ namespace PriviZo.Functions.Record
                 if (conn.State != ConnectionState.Open)
                     conn.Open();
                 String sqlStr = String.Format("Delete From [{0}] where {1} in {2}", tableName,keyName, rowidsStr);
-                int result = SQLiteClass.ExecuteNoneQuery(sqlStr, conn, null, null, ref errorMessage);
+                SQLiteClass.ExecuteNoneQuery(sqlStr, conn, null, null, ref errorMessage);
                 // Success is judged by an empty error message, not by the number of rows deleted.
                 if (string.IsNullOrEmpty(errorMessage))
                     return true;
@@ -1700,8 +1698,7 @@ namespace PriviZo.Functions.Record
                                     continue;
                                 }
                                 filePhoneList.Add(speak.Path);
-                                string path = GetSavePath(speak);
-                                savefilePathList.Add(path);
+                                savefilePathList.Add(GetSavePath(speak));
                             }
                         }
                     }
@@ -1720,8 +1717,7 @@ namespace PriviZo.Functions.Record
                                     continue;
                                 }
                                 filePhoneList.Add(memos.Path);
-                                string path = GetSavePath(memos);
-                                savefilePathList.Add(path);
+                                savefilePathList.Add(GetSavePath(memos));
                             }
                         }
                     }
