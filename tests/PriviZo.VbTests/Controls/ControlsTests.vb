@@ -79,7 +79,7 @@ Namespace Controls
 
         <Fact>
         Public Sub AnIndexPastTheEndGivesNothing()
-            ' 009 RssNews.SetInterface asks Nodes(0) and Nodes(1) of a tree that may still be empty.
+            ' RssNews.SetInterface asks Nodes(0) and Nodes(1) of a tree that may still be empty.
             Dim tree As ndTreeView = RecordTree(New List(Of String))
             Assert.Null(tree.Nodes(1))
         End Sub

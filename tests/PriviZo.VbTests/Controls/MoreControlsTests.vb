@@ -1,9 +1,8 @@
 Imports System.IO
 Imports System.Reflection
 Imports PriviZo.Windows.Controls
-Imports PriviZo.VbTests.Controls
 
-Namespace Controls10
+Namespace Controls
 
     Public Class TabPanelTests
 
