@@ -82,7 +82,7 @@ Public Class ndLabel
     ''' <summary>
     ''' Repaints the whole surface after a resize, since the drawn layout depends on the size.
     ''' </summary>
-    Private Sub MainForm_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
+    Private Sub ndLabel_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
         Me.Invalidate()
     End Sub
 

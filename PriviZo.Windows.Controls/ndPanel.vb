@@ -61,7 +61,7 @@ Public Class ndPanel
     ''' <summary>
     ''' Repaint on resize, because stretched or centred image placement depends on the size.
     ''' </summary>
-    Private Sub MainForm_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
+    Private Sub ndPanel_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
         Me.Invalidate()
     End Sub
 
