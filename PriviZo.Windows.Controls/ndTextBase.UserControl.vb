@@ -239,7 +239,7 @@ Public Class ndTextBase : Inherits System.Windows.Forms.UserControl
     ''' </summary>
     Public Overrides ReadOnly Property Focused() As Boolean
         Get
-            Return CType(Me.m_TextBox, System.Windows.Forms.Control).Focused()
+            Return Me.m_TextBox.Focused()
         End Get
     End Property
 
@@ -249,23 +249,23 @@ Public Class ndTextBase : Inherits System.Windows.Forms.UserControl
     ''' </summary>
     Public ReadOnly Property TextBoxHandle() As IntPtr
         Get
-            Return CType(Me.m_TextBox, System.Windows.Forms.Control).Handle()
+            Return Me.m_TextBox.Handle()
         End Get
     End Property
 
     Public ReadOnly Property Lines() As String()
         Get
-            Return CType(Me.m_TextBox, System.Windows.Forms.TextBox).Lines()
+            Return Me.m_TextBox.Lines()
         End Get
     End Property
 
     <Description("控制编辑控制项的文字是否可以扩展成ㄧ行以上。"), Category("Behavior"), DefaultValue(False)> _
      Public Property Multiline() As Boolean
         Get
-            Return CType(Me.m_TextBox, System.Windows.Forms.TextBox).Multiline
+            Return Me.m_TextBox.Multiline
         End Get
         Set(ByVal Value As Boolean)
-            CType(Me.m_TextBox, System.Windows.Forms.TextBox).Multiline = Value
+            Me.m_TextBox.Multiline = Value
         End Set
     End Property
 
@@ -275,10 +275,10 @@ Public Class ndTextBase : Inherits System.Windows.Forms.UserControl
     <DefaultValue(ControlChars.NullChar), Category("Behavior")> _
     Property PasswordChar() As Char
         Get
-            Return CType(Me.m_TextBox, System.Windows.Forms.TextBox).PasswordChar
+            Return Me.m_TextBox.PasswordChar
         End Get
         Set(ByVal Value As Char)
-            CType(Me.m_TextBox, System.Windows.Forms.TextBox).PasswordChar = Value
+            Me.m_TextBox.PasswordChar = Value
         End Set
     End Property
 
@@ -315,10 +315,10 @@ Property [ReadOnly]() As Boolean
     <Category("Appearance"), DefaultValue(0)> _
     Property ScrollBars() As System.Windows.Forms.ScrollBars
         Get
-            Return CType(Me.m_TextBox, System.Windows.Forms.TextBox).ScrollBars
+            Return Me.m_TextBox.ScrollBars
         End Get
         Set(ByVal Value As System.Windows.Forms.ScrollBars)
-            CType(Me.m_TextBox, System.Windows.Forms.TextBox).ScrollBars = Value
+            Me.m_TextBox.ScrollBars = Value
         End Set
     End Property
 
@@ -329,30 +329,30 @@ Property [ReadOnly]() As Boolean
     <Browsable(False), DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)> _
      Property SelectedText() As String
         Get
-            Return CType(Me.m_TextBox, System.Windows.Forms.TextBox).SelectedText
+            Return Me.m_TextBox.SelectedText
         End Get
         Set(ByVal value As String)
-            CType(Me.m_TextBox, System.Windows.Forms.TextBox).SelectedText = value
+            Me.m_TextBox.SelectedText = value
         End Set
     End Property
 
     <Browsable(False), DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)> _
      Property SelectionLength() As Integer
         Get
-            Return CType(Me.m_TextBox, System.Windows.Forms.TextBox).SelectionLength
+            Return Me.m_TextBox.SelectionLength
         End Get
         Set(ByVal Value As Integer)
-            CType(Me.m_TextBox, System.Windows.Forms.TextBox).SelectionLength = Value
+            Me.m_TextBox.SelectionLength = Value
         End Set
     End Property
 
     <Browsable(False), DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)> _
     Property SelectionStart() As Integer
         Get
-            Return CType(Me.m_TextBox, System.Windows.Forms.TextBox).SelectionStart
+            Return Me.m_TextBox.SelectionStart
         End Get
         Set(ByVal Value As Integer)
-            CType(Me.m_TextBox, System.Windows.Forms.TextBox).SelectionStart = Value
+            Me.m_TextBox.SelectionStart = Value
         End Set
     End Property
 
@@ -386,27 +386,27 @@ Property [ReadOnly]() As Boolean
     <DefaultValue(System.Windows.Forms.HorizontalAlignment.Left), Description("表示如何对齐编辑控制项的文字。"), Category("Appearance")> _
 Property TextAlign() As System.Windows.Forms.HorizontalAlignment
         Get
-            Return CType(Me.m_TextBox, System.Windows.Forms.TextBox).TextAlign
+            Return Me.m_TextBox.TextAlign
         End Get
         Set(ByVal Value As System.Windows.Forms.HorizontalAlignment)
-            CType(Me.m_TextBox, System.Windows.Forms.TextBox).TextAlign = Value
+            Me.m_TextBox.TextAlign = Value
         End Set
     End Property
 
     <Browsable(False)> _
 Public ReadOnly Property TextLength() As Integer
         Get
-            Return CType(Me.m_TextBox, System.Windows.Forms.TextBox).TextLength
+            Return Me.m_TextBox.TextLength
         End Get
     End Property
 
     <Description("表示多行编辑控制项是否自动换行。"), DefaultValue(True), Category("Behavior")> _
 Property WordWrap() As Boolean
         Get
-            Return CType(Me.m_TextBox, System.Windows.Forms.TextBox).WordWrap
+            Return Me.m_TextBox.WordWrap
         End Get
         Set(ByVal Value As Boolean)
-            CType(Me.m_TextBox, System.Windows.Forms.TextBox).WordWrap = Value
+            Me.m_TextBox.WordWrap = Value
         End Set
     End Property
 
