@@ -259,7 +259,7 @@ Partial Public Class ndTextn : Inherits PriviZo.Windows.Controls.ndTextBase
 
             ' Only the first byte of the character in the system default ANSI code page is tested,
             ' so a multi-byte character is judged by its lead byte.
-            If Not FunctionKeyByte(CByte(System.Text.Encoding.Default.GetBytes(e.KeyChar)(0))) Then Exit Do
+            If Not FunctionKeyByte(System.Text.Encoding.Default.GetBytes(e.KeyChar)(0)) Then Exit Do
             If MyBase.ReadOnly Then e.Handled = True : Exit Do
 
             ' Any value other than None counts as True here.
