@@ -8,7 +8,7 @@ Friend Class TabBar
     Sub New(ByVal dockTab As TabPanel)
         ' The bar paints itself double-buffered and repaints fully on resize, so tab layout must
         ' be recomputable from state at any paint.
-        Me.SetStyle(ControlStyles.AllPaintingInWmPaint Or ControlStyles.UserPaint Or ControlStyles.DoubleBuffer Or ControlStyles.ResizeRedraw Or ControlStyles.ResizeRedraw, True)
+        Me.SetStyle(ControlStyles.AllPaintingInWmPaint Or ControlStyles.UserPaint Or ControlStyles.DoubleBuffer Or ControlStyles.ResizeRedraw, True)
         ' Pages reads through m_TabPanel, so this comes first. A Nothing dockTab makes every later
         ' Pages access throw.
         m_TabPanel = dockTab
