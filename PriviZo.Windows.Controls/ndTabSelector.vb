@@ -1,4 +1,3 @@
-Imports PriviZo.Windows.Drawing.Text
 Imports System.Drawing.Drawing2D
 
 ''' <summary>

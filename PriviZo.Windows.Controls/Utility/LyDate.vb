@@ -1,5 +1,3 @@
-Imports PriviZo.Windows.Resources
-
 Namespace Utility
     ''' <summary>
     ''' 日期
