@@ -7,7 +7,7 @@ Public Class ndSearch
     ''' <summary>
     ''' Cleared whenever SearchTipText writes the tip into the empty box.
     ''' </summary>
-    Private m_blnOnChangeTipText As Boolean
+    Private m_blnUserText As Boolean
     ''' <summary>
     ''' Milliseconds, set through TimerInterval.
     ''' </summary>
@@ -85,16 +85,16 @@ Public Class ndSearch
     ''' </summary>
     Public Property SearchText() As String
         Get
-            Return If(m_blnOnChangeTipText, txtSearch.Text, "")
+            Return If(m_blnUserText, txtSearch.Text, "")
         End Get
         Set(ByVal value As String)
             If value = "" Then
-                m_blnOnChangeTipText = False
+                m_blnUserText = False
                 txtSearch.Text = ""
                 btn_clear.Visible = False
                 ShowTip()
             Else
-                m_blnOnChangeTipText = True
+                m_blnUserText = True
                 txtSearch.ForeColor = Color.Black
                 txtSearch.Text = value
             End If
@@ -111,7 +111,7 @@ Public Class ndSearch
             ' kept and the new tip is only stored.
             If txtSearch.Text = "" Then
                 txtSearch.Text = m_SearchTipText
-                m_blnOnChangeTipText = False
+                m_blnUserText = False
             End If
         End Set
     End Property
@@ -148,20 +148,20 @@ Public Class ndSearch
     End Sub
 
     Private Sub txtSearch_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtSearch.GotFocus
-        If m_blnOnChangeTipText Then Exit Sub
+        If m_blnUserText Then Exit Sub
         txtSearch.Text = ""
         txtSearch.ForeColor = Color.Black
-        m_blnOnChangeTipText = True
+        m_blnUserText = True
     End Sub
 
     Private Sub txtSearch_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtSearch.LostFocus
         If txtSearch.Text <> "" Then Exit Sub
-        m_blnOnChangeTipText = False
+        m_blnUserText = False
         ShowTip()
     End Sub
 
     Private Sub txtSearch_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtSearch.TextChanged
-        If Not m_blnOnChangeTipText Then Exit Sub
+        If Not m_blnUserText Then Exit Sub
         btn_clear.Visible = txtSearch.Text <> ""
         RaiseEvent TextChanged(Me, e)
         If Me.Timer Then
