@@ -207,7 +207,7 @@ Public Class InstallForm
         ' The temporary local copy sits in the shared temp folder and is deleted before each
         ' download or write, so stale content is never read back.
         Dim filepath_tmp As String = PriviZo.SDK.Utility.Folder.TempFolder & "chlinfo"
-        Dim createChlinfo As Boolean = True
+        Dim keepChlinfo As Boolean = True
         Dim localChl As String = ""
         Dim commandresult As String = ""
         localChl = PriviZo.SDK.Utility.Common.GetChannelID()
@@ -216,20 +216,20 @@ Public Class InstallForm
         End If
         If Not ndMobile Is Nothing AndAlso ndMobile.IsConnected Then
             If Not ndMobile.Exists(filepath) Then
-                createChlinfo = False
+                keepChlinfo = False
             Else
                 Try
                     If File.Exists(filepath_tmp) Then File.Delete(filepath_tmp)
                     If ndMobile.DownFromPhone(filepath, filepath_tmp) Then
                         Dim phoneChl As Object = PriviZo.SDK.Utility.IniClass.GetIniSectionKey("main", "chl", filepath_tmp)
                         If phoneChl = "0" Then '未有chl
-                            createChlinfo = False
+                            keepChlinfo = False
                         End If
                     End If
                 Catch ex As Exception
                 End Try
             End If
-            If Not createChlinfo Then
+            If Not keepChlinfo Then
                 Try
                     If File.Exists(filepath_tmp) Then File.Delete(filepath_tmp)
                     ' vbCrLf is appended to the ID value as it is stored in the ini file.
