@@ -240,7 +240,7 @@ Public Class InstallForm
                         ndMobile.SetAttribute("0", filepath, "775", commandresult)
                         File.Delete(filepath_tmp)
                     End If
-                Catch errorText As Exception
+                Catch ex As Exception
                     Debug.WriteLine("Delete File exception on install pxl")
                 End Try
             End If
@@ -696,7 +696,7 @@ Public Class InstallForm
         e.Cancel = Not Me.btnCancel.Enabled
     End Sub
 
-    Private Sub MainForm_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub InstallForm_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Me.Text = Language.GetString("Install.Text")
         lbl_Info.Text = Language.GetString("Install.Label.GetMessage") '正在获取软件信息 ...
         lbl_Status.Text = Language.GetString("Install.Label.Search") '正在查找 iPhone ...
@@ -729,10 +729,10 @@ Public Class InstallForm
     Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer1.Tick
         ' The animation cycles through the resources ActiveSync_1 to ActiveSync_16. At 150 ms per
         ' tick, one full cycle takes 2.4 seconds.
-        Static shengyin As Integer = 0
-        shengyin += 1
-        If shengyin > 16 Then shengyin = 1
-        pic_AtiveSync.Image = My.Resources.ResourceManager.GetObject("ActiveSync_" & CStr(shengyin), Globalization.CultureInfo.CurrentCulture)
+        Static frame As Integer = 0
+        frame += 1
+        If frame > 16 Then frame = 1
+        pic_AtiveSync.Image = My.Resources.ResourceManager.GetObject("ActiveSync_" & CStr(frame), Globalization.CultureInfo.CurrentCulture)
     End Sub
 
     Private Function IsInsideOutputPath(ByVal relativePath As String) As Boolean
