@@ -221,7 +221,7 @@ Public Class InstallForm
                 Try
                     If File.Exists(filepath_tmp) Then File.Delete(filepath_tmp)
                     If ndMobile.DownFromPhone(filepath, filepath_tmp) Then
-                        Dim phoneChl As Object = PriviZo.SDK.Utility.IniClass.GetIniSectionKey("main", "chl", filepath_tmp)
+                        Dim phoneChl As String = PriviZo.SDK.Utility.IniClass.GetIniSectionKey("main", "chl", filepath_tmp)
                         If phoneChl = "0" Then '未有chl
                             keepChlinfo = False
                         End If
@@ -649,7 +649,7 @@ Public Class InstallForm
                 lbl_Status.Text = Message
                 '准备传递的消息
                 Using wd As New StreamWriter(g_OutputPath & "temp.plist", False, System.Text.Encoding.ASCII)
-                    wd.Write("install" & Chr(9) & "ndapp.deb")
+                    wd.Write("install" & vbTab & "ndapp.deb")
                 End Using
                 btnCancel.Enabled = False
                 If Not Me.m_CancelInstall AndAlso ndMobile.CopyToPhone(g_OutputPath & "temp.plist", m_ndDeb_Install) Then
