@@ -64,16 +64,16 @@ Public Class InstallForm
                     Dim [option] As String = My.Application.CommandLineArgs(0).Trim.ToLower
                     If [option] = "/install" Then
                         Select Case softType
-                            Case enmSoftType.PXL
+                            Case enmSoftType.Pxl
                                 Me.InstallPxl(softPath)
-                            Case enmSoftType.Deb
+                            Case enmSoftType.deb
                                 Me.InstallDeb(softPath)
                         End Select
                     ElseIf [option] = "/uninstall" Then
                         Select Case softType
-                            Case enmSoftType.PXL
+                            Case enmSoftType.Pxl
                                 Me.UnInstallPxl(softPath)
-                            Case enmSoftType.Deb
+                            Case enmSoftType.deb
                                 Exit Select
                         End Select
                     End If
