@@ -1,4 +1,3 @@
-Imports ndFunctions
 Imports Microsoft.Win32
 Imports PriviZo.Mobile.iPhone
 Imports System.IO
