@@ -8,7 +8,7 @@ Imports PriviZo.Mobile.iPhone
 Namespace PkgInstallerTests
 
     ''' <summary>
-    ''' 007's forms and module run against the phone stand-in in a fresh phone folder.
+    ''' PkgInstaller's forms and module run against the phone stand-in in a fresh phone folder.
     ''' </summary>
     Public Class PkgInstallerTests
         Implements IDisposable
