@@ -34,7 +34,7 @@ Public Module Language
     End Function
 
     Private Function LoadLanguagePack() As Boolean
-        Dim b As Boolean = False
+        Dim loaded As Boolean = False
         Dim line As String = Nothing
         Dim linekey As String = ""
         Dim linevalue As String = ""
@@ -95,11 +95,11 @@ Public Module Language
                 Loop Until line Is Nothing
             End Using
 
-            b = True
+            loaded = True
         Catch ex As Exception
-            b = False
+            loaded = False
         End Try
 
-        Return b
+        Return loaded
     End Function
 End Module
