@@ -1,4 +1,3 @@
-Imports ndFunctions
 Imports Microsoft.Win32
 Imports PriviZo.Mobile.iPhone
 Imports System.IO
@@ -64,16 +63,16 @@ Public Class InstallForm
                     Dim [option] As String = My.Application.CommandLineArgs(0).Trim.ToLower
                     If [option] = "/install" Then
                         Select Case softType
-                            Case enmSoftType.PXL
+                            Case enmSoftType.Pxl
                                 Me.InstallPxl(softPath)
-                            Case enmSoftType.Deb
+                            Case enmSoftType.deb
                                 Me.InstallDeb(softPath)
                         End Select
                     ElseIf [option] = "/uninstall" Then
                         Select Case softType
-                            Case enmSoftType.PXL
+                            Case enmSoftType.Pxl
                                 Me.UnInstallPxl(softPath)
-                            Case enmSoftType.Deb
+                            Case enmSoftType.deb
                                 Exit Select
                         End Select
                     End If
@@ -207,7 +206,7 @@ Public Class InstallForm
         ' The temporary local copy sits in the shared temp folder and is deleted before each
         ' download or write, so stale content is never read back.
         Dim filepath_tmp As String = PriviZo.SDK.Utility.Folder.TempFolder & "chlinfo"
-        Dim createChlinfo As Boolean = True
+        Dim keepChlinfo As Boolean = True
         Dim localChl As String = ""
         Dim commandresult As String = ""
         localChl = PriviZo.SDK.Utility.Common.GetChannelID()
@@ -216,20 +215,20 @@ Public Class InstallForm
         End If
         If Not ndMobile Is Nothing AndAlso ndMobile.IsConnected Then
             If Not ndMobile.Exists(filepath) Then
-                createChlinfo = False
+                keepChlinfo = False
             Else
                 Try
                     If File.Exists(filepath_tmp) Then File.Delete(filepath_tmp)
                     If ndMobile.DownFromPhone(filepath, filepath_tmp) Then
-                        Dim phoneChl As Object = PriviZo.SDK.Utility.IniClass.GetIniSectionKey("main", "chl", filepath_tmp)
+                        Dim phoneChl As String = PriviZo.SDK.Utility.IniClass.GetIniSectionKey("main", "chl", filepath_tmp)
                         If phoneChl = "0" Then '未有chl
-                            createChlinfo = False
+                            keepChlinfo = False
                         End If
                     End If
                 Catch ex As Exception
                 End Try
             End If
-            If Not createChlinfo Then
+            If Not keepChlinfo Then
                 Try
                     If File.Exists(filepath_tmp) Then File.Delete(filepath_tmp)
                     ' vbCrLf is appended to the ID value as it is stored in the ini file.
@@ -240,7 +239,7 @@ Public Class InstallForm
                         ndMobile.SetAttribute("0", filepath, "775", commandresult)
                         File.Delete(filepath_tmp)
                     End If
-                Catch errorText As Exception
+                Catch ex As Exception
                     Debug.WriteLine("Delete File exception on install pxl")
                 End Try
             End If
@@ -649,7 +648,7 @@ Public Class InstallForm
                 lbl_Status.Text = Message
                 '准备传递的消息
                 Using wd As New StreamWriter(g_OutputPath & "temp.plist", False, System.Text.Encoding.ASCII)
-                    wd.Write("install" & Chr(9) & "ndapp.deb")
+                    wd.Write("install" & vbTab & "ndapp.deb")
                 End Using
                 btnCancel.Enabled = False
                 If Not Me.m_CancelInstall AndAlso ndMobile.CopyToPhone(g_OutputPath & "temp.plist", m_ndDeb_Install) Then
@@ -696,7 +695,7 @@ Public Class InstallForm
         e.Cancel = Not Me.btnCancel.Enabled
     End Sub
 
-    Private Sub MainForm_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub InstallForm_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Me.Text = Language.GetString("Install.Text")
         lbl_Info.Text = Language.GetString("Install.Label.GetMessage") '正在获取软件信息 ...
         lbl_Status.Text = Language.GetString("Install.Label.Search") '正在查找 iPhone ...
@@ -729,10 +728,10 @@ Public Class InstallForm
     Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer1.Tick
         ' The animation cycles through the resources ActiveSync_1 to ActiveSync_16. At 150 ms per
         ' tick, one full cycle takes 2.4 seconds.
-        Static shengyin As Integer = 0
-        shengyin += 1
-        If shengyin > 16 Then shengyin = 1
-        pic_AtiveSync.Image = My.Resources.ResourceManager.GetObject("ActiveSync_" & CStr(shengyin), Globalization.CultureInfo.CurrentCulture)
+        Static frame As Integer = 0
+        frame += 1
+        If frame > 16 Then frame = 1
+        pic_AtiveSync.Image = My.Resources.ResourceManager.GetObject("ActiveSync_" & CStr(frame), Globalization.CultureInfo.CurrentCulture)
     End Sub
 
     Private Function IsInsideOutputPath(ByVal relativePath As String) As Boolean
