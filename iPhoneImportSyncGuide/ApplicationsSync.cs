@@ -5,24 +5,23 @@ using System.IO;
 namespace iPhoneImportSyncGuide
 {
     /// <summary>
-    /// Imports installed applications; tmpFolder and tempFolder are separate fields and are not
-    /// interchangeable.
+    /// Imports installed applications from the phone's Applications folder into tmpFolder.
     /// </summary>
     public class ApplicationsSync : SyncInterface
     {
         #region 变量定义
         private string tmpFolder;
-        private string tempFolder;
+        private string applicationsFolder;
         public event EventHandler<SyncProgressEventArgs> SyncProgress;
         public event EventHandler<SyncCompletedEventArgs> SyncCompleted;
         #endregion
         /// <summary>
-        /// tempFolder is the phone's Applications folder under phoneFolder (its /var/mobile);
+        /// applicationsFolder is the phone's Applications folder under phoneFolder (its /var/mobile);
         /// tmpFolder receives each application's Info.plist under its .app name.
         /// </summary>
         public ApplicationsSync(string phoneFolder, string tmpFolder)
         {
-            this.tempFolder = System.IO.Path.Combine(phoneFolder, "Applications");
+            this.applicationsFolder = System.IO.Path.Combine(phoneFolder, "Applications");
             this.tmpFolder = tmpFolder;
         }
 
@@ -31,7 +30,7 @@ namespace iPhoneImportSyncGuide
             return Util.Import(this, () =>
             {
                 List<string> apps = new List<string>();
-                foreach (string app in Directory.GetDirectories(this.tempFolder, "*.app", SearchOption.AllDirectories))
+                foreach (string app in Directory.GetDirectories(this.applicationsFolder, "*.app", SearchOption.AllDirectories))
                 {
                     Util.CopyToTmp(Path.Combine(app, "Info.plist"), Path.Combine(this.tmpFolder, Path.GetFileName(app)));
                     apps.Add(Path.GetFileNameWithoutExtension(app));
