@@ -65,8 +65,7 @@ namespace iPhoneImportSyncGuide
         public static T Deserialize<T>(string file)
         {
 
-            T t;
-            t = default(T);
+            T t = default(T);
             try
             {
                 DataContractSerializer serializer = new DataContractSerializer(typeof(T));
