@@ -110,7 +110,7 @@ namespace PriviZo.Tests.RssNews
         }
 
         [Fact]
-        public void Job1_SitesListedAndTicksSavedToPhone()
+        public void SitesListedAndTicksSavedToPhone()
         {
             BookedChannelManage manage = new BookedChannelManage();
             Sites sites = manage.loadSite();
@@ -126,7 +126,7 @@ namespace PriviZo.Tests.RssNews
         }
 
         [Fact]
-        public void Job2_UserChannelAddEditRemove()
+        public void UserChannelAddEditRemove()
         {
             BookedChannelManage manage = new BookedChannelManage();
             Sites sites = manage.loadSite();
@@ -194,7 +194,7 @@ namespace PriviZo.Tests.RssNews
         }
 
         [Fact]
-        public void Job3_CheckUpdatePutsNewsOnPhone()
+        public void CheckUpdatePutsNewsOnPhone()
         {
             Settings(2, true);
             BookedChannelManage manage = new BookedChannelManage();
@@ -236,7 +236,7 @@ namespace PriviZo.Tests.RssNews
         }
 
         [Fact]
-        public void Job4_SettingsTimerExpiryAndEmptyLinks()
+        public void SettingsTimerExpiryAndEmptyLinks()
         {
             Settings(1, false);
             StaticCheckClass.BeginCheck(false);
