@@ -100,7 +100,7 @@ namespace PriviZo.Functions.RssNews.RssUtility
             {
                 if (t!=null)
                 {
-                    t("", "", 0, 0, string.Empty, 0, 0, 15);
+                    t("", "", 0, 0, string.Empty, 0, 0, (int)enmReadProgressType.WriteDb);
                 }
 
                 OldNewsManage oldNews = new OldNewsManage();
@@ -129,7 +129,7 @@ namespace PriviZo.Functions.RssNews.RssUtility
                             {
                                 if (t != null)
                                 {
-                                    t(site[i].Site, site[i][j].Title, 0, 0, string.Empty, 0, 0, 16);
+                                    t(site[i].Site, site[i][j].Title, 0, 0, string.Empty, 0, 0, (int)enmReadProgressType.ChannelNoUpdate);
                                 }
 
                                 StaticCheckClass.ndMobile.DeleteDirectory(StaticCheckClass.iPhoneNewsPath + site[i].Site + "/" + site[i][j].Title + "/", true);
