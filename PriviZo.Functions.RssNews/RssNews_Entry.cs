@@ -62,11 +62,10 @@ namespace PriviZo.Functions.RssNews
         {
             get
             {
-                string[] tmp = {
+                return new string[] {
                                    "Dlls\\RssNews.dll"
                                    ,"Dlls\\ImageEdit.dll"
                                };
-                return tmp;
             }
         }
 
@@ -114,7 +113,7 @@ namespace PriviZo.Functions.RssNews
                 {
                     if (!StaticCheckClass.isInitialized)
                     {
-                        StaticCheckClass.ndMobile = (iPhoneInterface)(object)this.ndMobile;
+                        StaticCheckClass.ndMobile = (iPhoneInterface)this.ndMobile;
                         StaticCheckClass.ndResource = this.ndResource;
                         StaticCheckClass.BeginCheck(true);
                     }

@@ -661,7 +661,7 @@ namespace PriviZo.Functions.RssNews.RssUtility
                             + dateString + ".jpg";
 
                         Http http = new Http();
-                        http.DownLoadFile(imageUrl, Folder.TempFolder + fileName, (ProgressBar)null, false);
+                        http.DownLoadFile(imageUrl, Folder.TempFolder + fileName, null, false);
 
                         if (File.Exists(Folder.TempFolder + fileName))
                         {

@@ -16,9 +16,7 @@ namespace PriviZo.Functions.RssNews.RssUtility
                     XmlSerializer serializer = new XmlSerializer(typeof(NewsInfoCollection));
                     using (System.IO.Stream stream = new System.IO.FileStream(tempPath, System.IO.FileMode.Open, System.IO.FileAccess.Read))
                     {
-                        NewsInfoCollection t = (NewsInfoCollection)serializer.Deserialize(stream);
-
-                        return t;
+                        return (NewsInfoCollection)serializer.Deserialize(stream);
                     }
                 }
                 catch
