@@ -290,7 +290,7 @@ namespace PriviZo.Functions.RssNews
         private void loadlvChannel(ChannelCollection cc, bool isFocus)
         {
             //是否需要保存 获取改变前的状态
-            bool flag = isNeedSave;
+            bool wasNeedSave = isNeedSave;
             lvChannel.BeginUpdate();//防止闪屏的语句
             this.lvChannel.Items.Clear();
             for (int i = 0; i < cc.Count; i++)
@@ -328,7 +328,7 @@ namespace PriviZo.Functions.RssNews
                 }
             }
             lvChannel.EndUpdate();//防止闪屏的语句
-            isNeedSave = flag;
+            isNeedSave = wasNeedSave;
         }
 
         private void lvChannel_ItemChecked(object sender, ItemCheckedEventArgs e)
@@ -580,12 +580,12 @@ namespace PriviZo.Functions.RssNews
             // Only LastModified is copied from the freshly loaded data, so check states the user
             // has not saved yet stay as they are. Sites and channels are matched by position, and
             // those beyond the stored ones keep their time.
-            Sites sites2 = bcManage.loadSite();
-            for (int i = 0; i < sites.Count && i < sites2.Count; i++)
+            Sites savedSites = bcManage.loadSite();
+            for (int i = 0; i < sites.Count && i < savedSites.Count; i++)
             {
-                for (int j = 0; j < sites[i].Count && j < sites2[i].Count; j++)
+                for (int j = 0; j < sites[i].Count && j < savedSites[i].Count; j++)
                 {
-                    sites[i][j].LastModified = sites2[i][j].LastModified;
+                    sites[i][j].LastModified = savedSites[i][j].LastModified;
                 }
             }
             loadlvChannel(currentChannels, false);

@@ -135,11 +135,11 @@ namespace PriviZo.Functions.RssNews
             else
             {
                 // Uses the phone stored by BeginCheck, so BeginCheck must have run before this.
-                RssDB db1 = RssDB.GetInstance(StaticCheckClass.ndMobile);
-                if (db1.Reload())
+                RssDB db = RssDB.GetInstance(StaticCheckClass.ndMobile);
+                if (db.Reload())
                 {
-                    db1.DeleteEmptyLink();
-                    if (db1.UploadDb())
+                    db.DeleteEmptyLink();
+                    if (db.UploadDb())
                     {
                         return true;
                     }

@@ -431,8 +431,8 @@ namespace PriviZo.Functions.RssNews.RssUtility
                 // once if the first call fails.
                 if (StaticCheckClass.ndMobile.VersionNumber >= 113 && chownStr != string.Empty)
                 {
-                    bool flag = StaticCheckClass.ndMobile.Chown(chownStr);
-                    if (!flag)
+                    bool isChowned = StaticCheckClass.ndMobile.Chown(chownStr);
+                    if (!isChowned)
                     {
                         StaticCheckClass.ndMobile.Chown(chownStr);
                     }
