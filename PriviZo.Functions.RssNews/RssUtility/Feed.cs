@@ -48,37 +48,37 @@ namespace PriviZo.Functions.RssNews.RssUtility
         /// <summary>
         /// Read Finish Event
         /// </summary>
-        FeedReadFinishHandler r;
+        FeedReadFinishHandler readFinish;
         public event FeedReadFinishHandler ReadFinish
         {
             [MethodImplAttribute(MethodImplOptions.Synchronized)]
             add
             {
-                r += value;
+                readFinish += value;
             }
             [MethodImplAttribute(MethodImplOptions.Synchronized)]
             remove
             {
-                r -= value;
+                readFinish -= value;
             }
         }
 
         /// <summary>
         /// 定义进度委托及进度事件
         /// </summary>
-        FeedReadProgressHandler t;
+        FeedReadProgressHandler readProgress;
 
         public event FeedReadProgressHandler ReadProgress
         {
             [MethodImplAttribute(MethodImplOptions.Synchronized)]
             add
             {
-                t += value;
+                readProgress += value;
             }
             [MethodImplAttribute(MethodImplOptions.Synchronized)]
             remove
             {
-                t -= value;
+                readProgress -= value;
             }
         }
       
@@ -98,9 +98,9 @@ namespace PriviZo.Functions.RssNews.RssUtility
                  && StaticCheckClass.ndMobile.Exists(StaticCheckClass.iPhoneNewsPath)
                  && !StaticCheckClass.ndMobile.Exists(StaticCheckClass.rssDb.rssDBOnPhone))
             {
-                if (t!=null)
+                if (readProgress!=null)
                 {
-                    t("", "", 0, 0, string.Empty, 0, 0, (int)enmReadProgressType.WriteDb);
+                    readProgress("", "", 0, 0, string.Empty, 0, 0, (int)enmReadProgressType.WriteDb);
                 }
 
                 OldNewsManage oldNews = new OldNewsManage();
@@ -127,9 +127,9 @@ namespace PriviZo.Functions.RssNews.RssUtility
                         {
                             if (StaticCheckClass.ndMobile.Exists(StaticCheckClass.iPhoneNewsPath + site[i].Site + "/" + site[i][j].Title + "/"))
                             {
-                                if (t != null)
+                                if (readProgress != null)
                                 {
-                                    t(site[i].Site, site[i][j].Title, 0, 0, string.Empty, 0, 0, (int)enmReadProgressType.ChannelNoUpdate);
+                                    readProgress(site[i].Site, site[i][j].Title, 0, 0, string.Empty, 0, 0, (int)enmReadProgressType.ChannelNoUpdate);
                                 }
 
                                 StaticCheckClass.ndMobile.DeleteDirectory(StaticCheckClass.iPhoneNewsPath + site[i].Site + "/" + site[i][j].Title + "/", true);
@@ -158,9 +158,9 @@ namespace PriviZo.Functions.RssNews.RssUtility
                 {
                     if (site[i][j].IsChecked)
                     {
-                        if (t!=null)
+                        if (readProgress!=null)
                         {
-                            t(site[i].Site, site[i][j].Title, currentCount, totalCount, string.Empty, 0, 0, 1);
+                            readProgress(site[i].Site, site[i][j].Title, currentCount, totalCount, string.Empty, 0, 0, 1);
                         }
 
                         switch (LoadChannel(site[i].Site, site[i][j], site[i].IsSystem, currentCount, totalCount))
@@ -179,9 +179,9 @@ namespace PriviZo.Functions.RssNews.RssUtility
                     }
                 }
             }
-            if (r != null)
+            if (readFinish != null)
             {
-                r(site, updateCount, timeOutCount, noUpdateCount);
+                readFinish(site, updateCount, timeOutCount, noUpdateCount);
             }
         }
 
@@ -329,9 +329,9 @@ namespace PriviZo.Functions.RssNews.RssUtility
                         
                         isUpdateDate = true;
 
-                        if (t!=null)
+                        if (readProgress!=null)
                         {
-                            t(siteName, channel.Title,
+                            readProgress(siteName, channel.Title,
                                 currentCount, totalCount, item.Title, ++subCurrentCount, totalNewsCount, 3);
                         }
 
@@ -507,9 +507,9 @@ namespace PriviZo.Functions.RssNews.RssUtility
                             File.Delete(netInfoPath);
                         }
 
-                        if (t != null)
+                        if (readProgress != null)
                         {
-                            t(siteName, channel.Title,
+                            readProgress(siteName, channel.Title,
                                 currentCount, totalCount, nowProperty[4].Substring(nowProperty[4].LastIndexOf('/')), i - start, count, 2);
                         }
                     }
