@@ -205,7 +205,7 @@ namespace PriviZo.Functions.RssNews.RssUtility
                 DateTime dt = response.LastModified;
                 Stream stream = response.GetResponseStream();
 
-                if (Get_CH(response.Headers["Content-Type"].ToString()) == "GBK")
+                if (GetCharset(response.Headers["Content-Type"].ToString()) == "GBK")
                 {
                     StreamReader re = new StreamReader(stream, Encoding.GetEncoding("GB2312"));
                     doc.Load(re);
@@ -218,17 +218,17 @@ namespace PriviZo.Functions.RssNews.RssUtility
                 DateTime pubDate;
                 try
                 {
-                    string pubdate1 = doc.DocumentElement["channel"].SelectSingleNode("pubDate").InnerText;
-                    string _pubdate = pubdate1;
-                    int nIndex = pubdate1.ToLower().IndexOf("gmt");
+                    string pubDateText = doc.DocumentElement["channel"].SelectSingleNode("pubDate").InnerText;
+                    string _pubdate = pubDateText;
+                    int nIndex = pubDateText.ToLower().IndexOf("gmt");
 
                     if (nIndex > 0)
                     {
-                        _pubdate = pubdate1.Substring(0, nIndex).TrimEnd();
-                        nIndex = pubdate1.IndexOf(" ", nIndex);
+                        _pubdate = pubDateText.Substring(0, nIndex).TrimEnd();
+                        nIndex = pubDateText.IndexOf(" ", nIndex);
                         if (nIndex > 0)
                         {
-                            _pubdate += pubdate1.Substring(nIndex).TrimStart();
+                            _pubdate += pubDateText.Substring(nIndex).TrimStart();
                         }
                     }
 
@@ -413,8 +413,8 @@ namespace PriviZo.Functions.RssNews.RssUtility
         private int LoadNdSourceChannel(string siteName, Channel channel, bool isSystemDefine, int currentCount, int totalCount)
         {
             string userId = "";
-            string string1 = "1*{0}*{1}*280*{2}*{3}";
-            string apiString = string.Format(string1, StaticCheckClass.ndMobile.Serial, userId, channel.ID, channel.LastModified.ToString());
+            string format = "1*{0}*{1}*280*{2}*{3}";
+            string apiString = string.Format(format, StaticCheckClass.ndMobile.Serial, userId, channel.ID, channel.LastModified.ToString());
             apiString = new SecurityHelper().UrlIncrypt(apiString);
             string fullAppUrl = "http://panda.news.example/rss/LoadChannel.aspx?info=" + apiString;
             string listAppString = string.Empty;
@@ -703,11 +703,10 @@ namespace PriviZo.Functions.RssNews.RssUtility
             return content;
         }
         #region 转换函数
-        private string Get_CH(string s)
+        private string GetCharset(string s)
         {
-            int s1 = s.IndexOf("charset=") + 8;
-            string tempS = s.Substring(s1, s.Length - s1);
-            return tempS;
+            int start = s.IndexOf("charset=") + 8;
+            return s.Substring(start, s.Length - start);
         }
 
         private string RemoveHtmlTag(string strInput)
