@@ -62,11 +62,10 @@ namespace PriviZo.Functions.RssNews
         {
             get
             {
-                string[] tmp = {
+                return new string[] {
                                    "Dlls\\RssNews.dll"
                                    ,"Dlls\\ImageEdit.dll"
                                };
-                return tmp;
             }
         }
 
@@ -114,7 +113,7 @@ namespace PriviZo.Functions.RssNews
                 {
                     if (!StaticCheckClass.isInitialized)
                     {
-                        StaticCheckClass.ndMobile = (iPhoneInterface)(object)this.ndMobile;
+                        StaticCheckClass.ndMobile = (iPhoneInterface)this.ndMobile;
                         StaticCheckClass.ndResource = this.ndResource;
                         StaticCheckClass.BeginCheck(true);
                     }
@@ -136,11 +135,11 @@ namespace PriviZo.Functions.RssNews
             else
             {
                 // Uses the phone stored by BeginCheck, so BeginCheck must have run before this.
-                RssDB db1 = RssDB.GetInstance(StaticCheckClass.ndMobile);
-                if (db1.Reload())
+                RssDB db = RssDB.GetInstance(StaticCheckClass.ndMobile);
+                if (db.Reload())
                 {
-                    db1.DeleteEmptyLink();
-                    if (db1.UploadDb())
+                    db.DeleteEmptyLink();
+                    if (db.UploadDb())
                     {
                         return true;
                     }

@@ -48,37 +48,37 @@ namespace PriviZo.Functions.RssNews.RssUtility
         /// <summary>
         /// Read Finish Event
         /// </summary>
-        FeedReadFinishHandler r;
+        FeedReadFinishHandler readFinish;
         public event FeedReadFinishHandler ReadFinish
         {
             [MethodImplAttribute(MethodImplOptions.Synchronized)]
             add
             {
-                r += value;
+                readFinish += value;
             }
             [MethodImplAttribute(MethodImplOptions.Synchronized)]
             remove
             {
-                r -= value;
+                readFinish -= value;
             }
         }
 
         /// <summary>
         /// 定义进度委托及进度事件
         /// </summary>
-        FeedReadProgressHandler t;
+        FeedReadProgressHandler readProgress;
 
         public event FeedReadProgressHandler ReadProgress
         {
             [MethodImplAttribute(MethodImplOptions.Synchronized)]
             add
             {
-                t += value;
+                readProgress += value;
             }
             [MethodImplAttribute(MethodImplOptions.Synchronized)]
             remove
             {
-                t -= value;
+                readProgress -= value;
             }
         }
       
@@ -98,9 +98,9 @@ namespace PriviZo.Functions.RssNews.RssUtility
                  && StaticCheckClass.ndMobile.Exists(StaticCheckClass.iPhoneNewsPath)
                  && !StaticCheckClass.ndMobile.Exists(StaticCheckClass.rssDb.rssDBOnPhone))
             {
-                if (t!=null)
+                if (readProgress!=null)
                 {
-                    t("", "", 0, 0, string.Empty, 0, 0, 15);
+                    readProgress("", "", 0, 0, string.Empty, 0, 0, (int)enmReadProgressType.WriteDb);
                 }
 
                 OldNewsManage oldNews = new OldNewsManage();
@@ -127,9 +127,9 @@ namespace PriviZo.Functions.RssNews.RssUtility
                         {
                             if (StaticCheckClass.ndMobile.Exists(StaticCheckClass.iPhoneNewsPath + site[i].Site + "/" + site[i][j].Title + "/"))
                             {
-                                if (t != null)
+                                if (readProgress != null)
                                 {
-                                    t(site[i].Site, site[i][j].Title, 0, 0, string.Empty, 0, 0, 16);
+                                    readProgress(site[i].Site, site[i][j].Title, 0, 0, string.Empty, 0, 0, (int)enmReadProgressType.ChannelNoUpdate);
                                 }
 
                                 StaticCheckClass.ndMobile.DeleteDirectory(StaticCheckClass.iPhoneNewsPath + site[i].Site + "/" + site[i][j].Title + "/", true);
@@ -158,9 +158,9 @@ namespace PriviZo.Functions.RssNews.RssUtility
                 {
                     if (site[i][j].IsChecked)
                     {
-                        if (t!=null)
+                        if (readProgress!=null)
                         {
-                            t(site[i].Site, site[i][j].Title, currentCount, totalCount, string.Empty, 0, 0, 1);
+                            readProgress(site[i].Site, site[i][j].Title, currentCount, totalCount, string.Empty, 0, 0, 1);
                         }
 
                         switch (LoadChannel(site[i].Site, site[i][j], site[i].IsSystem, currentCount, totalCount))
@@ -179,9 +179,9 @@ namespace PriviZo.Functions.RssNews.RssUtility
                     }
                 }
             }
-            if (r != null)
+            if (readFinish != null)
             {
-                r(site, updateCount, timeOutCount, noUpdateCount);
+                readFinish(site, updateCount, timeOutCount, noUpdateCount);
             }
         }
 
@@ -205,7 +205,7 @@ namespace PriviZo.Functions.RssNews.RssUtility
                 DateTime dt = response.LastModified;
                 Stream stream = response.GetResponseStream();
 
-                if (Get_CH(response.Headers["Content-Type"].ToString()) == "GBK")
+                if (GetCharset(response.Headers["Content-Type"].ToString()) == "GBK")
                 {
                     StreamReader re = new StreamReader(stream, Encoding.GetEncoding("GB2312"));
                     doc.Load(re);
@@ -218,17 +218,17 @@ namespace PriviZo.Functions.RssNews.RssUtility
                 DateTime pubDate;
                 try
                 {
-                    string pubdate1 = doc.DocumentElement["channel"].SelectSingleNode("pubDate").InnerText;
-                    string _pubdate = pubdate1;
-                    int nIndex = pubdate1.ToLower().IndexOf("gmt");
+                    string pubDateText = doc.DocumentElement["channel"].SelectSingleNode("pubDate").InnerText;
+                    string _pubdate = pubDateText;
+                    int nIndex = pubDateText.ToLower().IndexOf("gmt");
 
                     if (nIndex > 0)
                     {
-                        _pubdate = pubdate1.Substring(0, nIndex).TrimEnd();
-                        nIndex = pubdate1.IndexOf(" ", nIndex);
+                        _pubdate = pubDateText.Substring(0, nIndex).TrimEnd();
+                        nIndex = pubDateText.IndexOf(" ", nIndex);
                         if (nIndex > 0)
                         {
-                            _pubdate += pubdate1.Substring(nIndex).TrimStart();
+                            _pubdate += pubDateText.Substring(nIndex).TrimStart();
                         }
                     }
 
@@ -329,9 +329,9 @@ namespace PriviZo.Functions.RssNews.RssUtility
                         
                         isUpdateDate = true;
 
-                        if (t!=null)
+                        if (readProgress!=null)
                         {
-                            t(siteName, channel.Title,
+                            readProgress(siteName, channel.Title,
                                 currentCount, totalCount, item.Title, ++subCurrentCount, totalNewsCount, 3);
                         }
 
@@ -413,8 +413,8 @@ namespace PriviZo.Functions.RssNews.RssUtility
         private int LoadNdSourceChannel(string siteName, Channel channel, bool isSystemDefine, int currentCount, int totalCount)
         {
             string userId = "";
-            string string1 = "1*{0}*{1}*280*{2}*{3}";
-            string apiString = string.Format(string1, StaticCheckClass.ndMobile.Serial, userId, channel.ID, channel.LastModified.ToString());
+            string format = "1*{0}*{1}*280*{2}*{3}";
+            string apiString = string.Format(format, StaticCheckClass.ndMobile.Serial, userId, channel.ID, channel.LastModified.ToString());
             apiString = new SecurityHelper().UrlIncrypt(apiString);
             string fullAppUrl = "http://panda.news.example/rss/LoadChannel.aspx?info=" + apiString;
             string listAppString = string.Empty;
@@ -507,9 +507,9 @@ namespace PriviZo.Functions.RssNews.RssUtility
                             File.Delete(netInfoPath);
                         }
 
-                        if (t != null)
+                        if (readProgress != null)
                         {
-                            t(siteName, channel.Title,
+                            readProgress(siteName, channel.Title,
                                 currentCount, totalCount, nowProperty[4].Substring(nowProperty[4].LastIndexOf('/')), i - start, count, 2);
                         }
                     }
@@ -661,7 +661,7 @@ namespace PriviZo.Functions.RssNews.RssUtility
                             + dateString + ".jpg";
 
                         Http http = new Http();
-                        http.DownLoadFile(imageUrl, Folder.TempFolder + fileName, (ProgressBar)null, false);
+                        http.DownLoadFile(imageUrl, Folder.TempFolder + fileName, null, false);
 
                         if (File.Exists(Folder.TempFolder + fileName))
                         {
@@ -703,11 +703,10 @@ namespace PriviZo.Functions.RssNews.RssUtility
             return content;
         }
         #region 转换函数
-        private string Get_CH(string s)
+        private string GetCharset(string s)
         {
-            int s1 = s.IndexOf("charset=") + 8;
-            string tempS = s.Substring(s1, s.Length - s1);
-            return tempS;
+            int start = s.IndexOf("charset=") + 8;
+            return s.Substring(start, s.Length - start);
         }
 
         private string RemoveHtmlTag(string strInput)
